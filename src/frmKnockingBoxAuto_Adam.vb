@@ -166,8 +166,8 @@ Public Class frmKnockingBoxAuto_Adam
         sb.Replace(" ", "")
         For i As Integer = 0 To sb.Length - 1
             Dim c As Char = sb(i)
-            If c.CompareTo(ChrW(31)) >= 0 AndAlso _
-               c.CompareTo(ChrW(127)) < 0 Then
+            If c.CompareTo(ChrW(31)) < 0 OrElse _
+               c.CompareTo(ChrW(127)) >= 0 Then
                 sb.Replace(c, " ")
             End If
         Next i
@@ -473,10 +473,10 @@ Public Class frmKnockingBoxAuto_Adam
 
 
                 'Insert Into database.. save knocking box data
-                clsDbKNOCKINGBOX.Insert(strKnockingBoxRFID, strKnockingBoxName, stkKnockingBoxHeifer, strTag, strUnTag, False, True, strNLISException, strNLISInstructions, Now())
+                clsDbKNOCKINGBOX.Insert(strKnockingBoxRFID, strKnockingBoxName, stkKnockingBoxHeifer, strTag, strUnTag, False, True, strNLISException, strNLISInstructions, Now(), Nothing, Nothing, Nothing)
             Else
                 'Insert Into database.. save knocking box data
-                clsDbKNOCKINGBOX.Insert(strKnockingBoxRFID, strKnockingBoxName, stkKnockingBoxHeifer, strTag, strUnTag, False, False, "", "", Now())
+                clsDbKNOCKINGBOX.Insert(strKnockingBoxRFID, strKnockingBoxName, stkKnockingBoxHeifer, strTag, strUnTag, False, False, "", "", Now(), Nothing, Nothing, Nothing)
             End If
 
             'Reset All after save.. or if no instruction
@@ -528,6 +528,10 @@ Public Class frmKnockingBoxAuto_Adam
     End Sub
 
 #End Region
+
+    Private Sub ExitToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExitToolStripMenuItem.Click
+        Me.Close()
+    End Sub
 
     Private Sub DatabaseToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DatabaseToolStripMenuItem.Click
         Dim frmDatabaseConnection As New frmDatabaseConnection(gStrSoftwareVersion)
