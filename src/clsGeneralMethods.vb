@@ -649,7 +649,7 @@ Public Class clsGeneralMethods
         For i As Integer = 0 To source.Length - 1
             If Not (Char.IsControl(source, i)) Then
                 sb.Append(source(i))
-            ElseIf (KeepCRLF AndAlso i < source.Length - 1 AndAlso source.Substring(i, 2) = vbCrLf) Then
+            ElseIf KeepCRLF AndAlso ((i < source.Length - 1 AndAlso source.Substring(i, 2) = vbCrLf) OrElse (i > 0 AndAlso source.Substring(i - 1, 2) = vbCrLf)) Then
                 sb.Append(source(i))
             End If
         Next

@@ -69,6 +69,7 @@ Namespace SerialNET
                                        If(StopBits = StopBits.Two, IO.Ports.StopBits.Two, IO.Ports.StopBits.One))
             port.ReadTimeout = 200
             port.Open()
+            port.DiscardInBuffer() ' as on a real port, what came while it was closed is gone
             If SynchronizationContext.Current IsNot Nothing Then m_context = SynchronizationContext.Current
             m_port = port
             m_running = True

@@ -1,0 +1,46 @@
+''' <summary>
+''' Answers a dialog that the program opens on the test's thread: while the dialog's modal loop runs,
+''' a timer on that thread finds the open form with the given title, fills its first text box when a
+''' text is given, and clicks the named button.
+''' </summary>
+Friend Class DialogAnswerer
+    Implements IDisposable
+
+    Private WithEvents m_tmr As New Timer With {.Interval = 100}
+    Private ReadOnly m_strTitle As String
+    Private ReadOnly m_strText As String
+    Private ReadOnly m_strButton As String
+    Public Answered As Integer
+
+    Public Sub New(ByVal strTitle As String, ByVal strButton As String, Optional ByVal strText As String = Nothing)
+        m_strTitle = strTitle
+        m_strButton = strButton
+        m_strText = strText
+        m_tmr.Start()
+    End Sub
+
+    Private Sub m_tmr_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles m_tmr.Tick
+        For Each frm As Form In Application.OpenForms.Cast(Of Form).ToList()
+            If frm.Visible AndAlso frm.Text = m_strTitle Then
+                Dim controls As List(Of Control) = AllControls(frm)
+                If m_strText IsNot Nothing Then controls.OfType(Of TextBox)().First().Text = m_strText
+                controls.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = m_strButton).PerformClick()
+                Answered += 1
+            End If
+        Next
+    End Sub
+
+    Private Shared Function AllControls(ByVal parent As Control) As List(Of Control)
+        Dim list As New List(Of Control)
+        For Each child As Control In parent.Controls
+            list.Add(child)
+            list.AddRange(AllControls(child))
+        Next
+        Return list
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        m_tmr.Dispose()
+    End Sub
+
+End Class
