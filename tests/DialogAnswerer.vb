@@ -1,7 +1,8 @@
 ''' <summary>
 ''' Answers a dialog that the program opens on the test's thread: while the dialog's modal loop runs,
-''' a timer on that thread finds the open form with the given title, fills its first text box when a
-''' text is given, and clicks the named button.
+''' a timer on that thread finds the open form whose title starts with the given one, fills its first
+''' text box when a text is given, runs the given action on it, and clicks the named button (closes it
+''' when no button is named).
 ''' </summary>
 Friend Class DialogAnswerer
     Implements IDisposable
@@ -10,22 +11,29 @@ Friend Class DialogAnswerer
     Private ReadOnly m_strTitle As String
     Private ReadOnly m_strText As String
     Private ReadOnly m_strButton As String
+    Private ReadOnly m_fill As Action(Of Form)
     Public Answered As Integer
 
-    Public Sub New(ByVal strTitle As String, ByVal strButton As String, Optional ByVal strText As String = Nothing)
+    Public Sub New(ByVal strTitle As String, ByVal strButton As String, Optional ByVal strText As String = Nothing, Optional ByVal fill As Action(Of Form) = Nothing)
         m_strTitle = strTitle
         m_strButton = strButton
         m_strText = strText
+        m_fill = fill
         m_tmr.Start()
     End Sub
 
     Private Sub m_tmr_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles m_tmr.Tick
         For Each frm As Form In Application.OpenForms.Cast(Of Form).ToList()
-            If frm.Visible AndAlso frm.Text = m_strTitle Then
+            If frm.Visible AndAlso frm.Text.StartsWith(m_strTitle) Then
                 Dim controls As List(Of Control) = AllControls(frm)
                 If m_strText IsNot Nothing Then controls.OfType(Of TextBox)().First().Text = m_strText
-                controls.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = m_strButton).PerformClick()
+                If m_fill IsNot Nothing Then m_fill(frm)
                 Answered += 1
+                If m_strButton Is Nothing Then
+                    frm.Close()
+                Else
+                    controls.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = m_strButton).PerformClick()
+                End If
             End If
         Next
     End Sub
