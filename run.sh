@@ -34,20 +34,21 @@ for _ in $(seq 100); do grep -q ready "$data/sqlserver.log" && break; sleep 0.1;
 . stubs/devices.sh "$data/devices"
 
 if [ -z "${DISPLAY:-}" ]; then
-    Xvfb :71 -screen 0 1280x1024x24 > /dev/null 2>&1 &
+    Xvfb -displayfd 5 -screen 0 1280x1024x24 5> "$data/display" > /dev/null 2>&1 &
     pids+=($!)
-    export DISPLAY=:71
-    sleep 1
+    for _ in $(seq 50); do [ -s "$data/display" ] && break; sleep 0.1; done
+    export DISPLAY=":$(cat "$data/display")"
 fi
 export MONO_IOMAP=all
 
 if [ "$mode" = test ]; then
     set +e
-    dotnet test tests/ValtatiaPCSKnockingbox.Tests.vbproj --no-build 2>&1 | tee "$data/test.log"
+    dotnet test tests/ValtatiaPCSKnockingbox.Tests.vbproj --no-build ${KB_TEST_ARGS:-} 2>&1 | tee "$data/test.log"
     status=${PIPESTATUS[0]}
-    summary=$(grep -E "^(Passed|Failed)!" "$data/test.log" | tail -n 1)
-    passed=$(echo "$summary" | sed -n 's/.*Passed: *\([0-9]*\).*/\1/p')
-    failed=$(echo "$summary" | sed -n 's/.*Failed: *\([0-9]*\).*/\1/p')
+    passed=$(grep -oE "Passed: *[0-9]+" "$data/test.log" | tail -n 1 | grep -oE "[0-9]+")
+    failed=$(grep -oE "Failed: *[0-9]+" "$data/test.log" | tail -n 1 | grep -oE "[0-9]+")
+    # A test run that ended early (a crashed test host) counts as a failure.
+    [ "$status" -ne 0 ] && [ "${failed:-0}" -eq 0 ] && failed=1
     echo "${passed:-0} passed, ${failed:-0} failed"
     exit $status
 fi

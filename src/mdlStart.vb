@@ -32,7 +32,18 @@ Module mdlStart
     Sub Main()
         LoadSettings()
         If clsGeneralMethods.ConnectToDatabase(g_strConnectionString) Then
-            Application.Run(New frmKnockingBoxAuto_Adam)
+            Dim context As New ApplicationContext(New frmKnockingBoxAuto_Adam)
+            ' Under Mono the quit that closing the window posts goes to the closed window and is lost,
+            ' so once the window has closed a timer ends the message loop (again after the form's own
+            ' cycle, which pumps messages itself, has returned).
+            Using tmrExit As New Timer With {.Interval = 500}
+                AddHandler tmrExit.Tick, Sub() Application.ExitThread()
+                AddHandler context.MainForm.FormClosed, Sub()
+                                                            context.MainForm = Nothing
+                                                            tmrExit.Start()
+                                                        End Sub
+                Application.Run(context)
+            End Using
         Else
             CheckFirstTimeRun(False)
         End If

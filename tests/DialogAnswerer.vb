@@ -47,6 +47,40 @@ Friend Class DialogAnswerer
         Return list
     End Function
 
+    Private Shared ReadOnly s_work As New Concurrent.BlockingCollection(Of Action)
+    Private Shared s_uiThread As Threading.Thread
+
+    ''' <summary>
+    ''' Runs a part of the program on the tests' one window thread, as on the program's main thread:
+    ''' under Mono a quit that the closing of a window posts goes to the first thread that used windows.
+    ''' </summary>
+    Public Shared Sub OnUiThread(ByVal action As Action)
+        SyncLock s_work
+            If s_uiThread Is Nothing Then
+                s_uiThread = New Threading.Thread(Sub()
+                                                      For Each work As Action In s_work.GetConsumingEnumerable()
+                                                          work()
+                                                      Next
+                                                  End Sub) With {.IsBackground = True}
+                s_uiThread.SetApartmentState(Threading.ApartmentState.STA)
+                s_uiThread.Start()
+            End If
+        End SyncLock
+        Dim failure As Exception = Nothing
+        Using done As New Threading.ManualResetEventSlim
+            s_work.Add(Sub()
+                           Try
+                               action()
+                           Catch ex As Exception
+                               failure = ex
+                           End Try
+                           done.Set()
+                       End Sub)
+            done.Wait()
+        End Using
+        If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         m_tmr.Dispose()
     End Sub

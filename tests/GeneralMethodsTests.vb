@@ -36,11 +36,13 @@ Public Class GeneralMethodsTests
     Public Sub CsvImportKeepsQuotedCommasAndSkipsLongRowsAndExportQuotesAll()
         Dim strIn As String = Path.Combine(m_strFolder, "in.csv")
         File.WriteAllText(strIn, "Name,Qty" & vbCrLf & """Smith, J"",12" & vbCrLf & "Jones,3,extra" & vbCrLf & "Brown,45" & vbCrLf)
-        Dim ds As DataSet
-        Using answer As New DialogAnswerer("File Validation Error", "OK")
-            ds = New clsGeneralMethods().ConvertcsvToDataset(strIn, "Stock", ",")
-            Assert.Equal(1, answer.Answered)
-        End Using
+        Dim ds As DataSet = Nothing
+        DialogAnswerer.OnUiThread(Sub()
+                                       Using answer As New DialogAnswerer("File Validation Error", "OK")
+                                           ds = New clsGeneralMethods().ConvertcsvToDataset(strIn, "Stock", ",")
+                                           Assert.Equal(1, answer.Answered)
+                                       End Using
+                                   End Sub)
         Dim rows = ds.Tables("Stock").Rows
         Assert.Equal(2, rows.Count)
         Assert.Equal("Smith, J", rows(0)("Name"))
@@ -53,10 +55,12 @@ Public Class GeneralMethodsTests
 
     <Fact>
     Public Sub ExcelImportRefusesOtherFileTypes()
-        Using answer As New DialogAnswerer("Error wrong file type", "OK")
-            Assert.Null(New clsGeneralMethods().ReadExcelIntoDataset(Path.Combine(m_strFolder, "stock.csv")))
-            Assert.Equal(1, answer.Answered)
-        End Using
+        DialogAnswerer.OnUiThread(Sub()
+                                       Using answer As New DialogAnswerer("Error wrong file type", "OK")
+                                           Assert.Null(New clsGeneralMethods().ReadExcelIntoDataset(Path.Combine(m_strFolder, "stock.csv")))
+                                           Assert.Equal(1, answer.Answered)
+                                       End Using
+                                   End Sub)
     End Sub
 
     <Fact>

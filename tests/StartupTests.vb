@@ -52,13 +52,15 @@ Public Class StartupTests
     <Fact>
     Public Sub FirstRunOfTheSingleEditionCreatesTheDatabaseOnTheInstanceAndAsksForARestart()
         Dim strName As String = FirstRunOf("single")
-        Using lost As New DialogAnswerer("Database Connection Settings", "OK", fill:=AddressOf ChooseCreateNewDatabase),
-              password As New DialogAnswerer("Password required!", "OK", "knockbox"),
-              done As New DialogAnswerer("Create New Database", "OK"),
-              restart As New DialogAnswerer("Restart Program", Nothing)
-            mdlStart.Main()
-            Assert.Equal(1, restart.Answered)
-        End Using
+        DialogAnswerer.OnUiThread(Sub()
+            Using lost As New DialogAnswerer("Database Connection Settings", "OK", fill:=AddressOf ChooseCreateNewDatabase),
+                  password As New DialogAnswerer("Password required!", "OK", "knockbox"),
+                  done As New DialogAnswerer("Create New Database", "OK"),
+                  restart As New DialogAnswerer("Restart Program", Nothing)
+                mdlStart.Main()
+                Assert.Equal(1, restart.Answered)
+            End Using
+                                       End Sub)
         AssertSetUp(m_strInstance, strName)
     End Sub
 
@@ -72,15 +74,17 @@ Public Class StartupTests
                                           enterprise.txtUser.Text = "sa"
                                           enterprise.txtPassword.Text = "secret"
                                       End Sub
-        Using lost As New DialogAnswerer("Database Connection Settings", "OK", fill:=AddressOf ChooseCreateNewDatabase),
-              password As New DialogAnswerer("Password required!", "OK", "knockbox"),
-              create As New DialogAnswerer("Create Database", "Create", fill:=fill),
-              done As New DialogAnswerer("Create New Database", "OK"),
-              restart As New DialogAnswerer("Restart Program", Nothing)
-            mdlStart.Main()
-            Assert.Equal(1, create.Answered)
-            Assert.Equal(1, restart.Answered)
-        End Using
+        DialogAnswerer.OnUiThread(Sub()
+            Using lost As New DialogAnswerer("Database Connection Settings", "OK", fill:=AddressOf ChooseCreateNewDatabase),
+                  password As New DialogAnswerer("Password required!", "OK", "knockbox"),
+                  create As New DialogAnswerer("Create Database", "Create", fill:=fill),
+                  done As New DialogAnswerer("Create New Database", "OK"),
+                  restart As New DialogAnswerer("Restart Program", Nothing)
+                mdlStart.Main()
+                Assert.Equal(1, create.Answered)
+                Assert.Equal(1, restart.Answered)
+            End Using
+                                       End Sub)
         AssertSetUp(m_strInstance, strName)
     End Sub
 
@@ -96,14 +100,16 @@ Public Class StartupTests
                                           connection.txtUser.Text = "sa"
                                           connection.txtPassword.Text = "secret"
                                       End Sub
-        Using lost As New DialogAnswerer("Database Connection Settings", "OK", fill:=Sub(frm) strShown = DirectCast(frm, frmDatabaseConnectionLost).lblText.Text),
-              password As New DialogAnswerer("Password required!", "OK", "knockbox"),
-              connection As New DialogAnswerer("Database Connection - ", "Save", fill:=fill),
-              saved As New DialogAnswerer("Database Settings", "OK"),
-              restart As New DialogAnswerer("Restart Program", Nothing)
-            mdlStart.Main()
-            Assert.Equal(1, restart.Answered)
-        End Using
+        DialogAnswerer.OnUiThread(Sub()
+            Using lost As New DialogAnswerer("Database Connection Settings", "OK", fill:=Sub(frm) strShown = DirectCast(frm, frmDatabaseConnectionLost).lblText.Text),
+                  password As New DialogAnswerer("Password required!", "OK", "knockbox"),
+                  connection As New DialogAnswerer("Database Connection - ", "Save", fill:=fill),
+                  saved As New DialogAnswerer("Database Settings", "OK"),
+                  restart As New DialogAnswerer("Restart Program", Nothing)
+                mdlStart.Main()
+                Assert.Equal(1, restart.Answered)
+            End Using
+                                       End Sub)
         Assert.StartsWith("System can not connect to Database Server.", strShown)
         AssertSetUp(m_strInstance, "KnockingBox")
     End Sub
@@ -115,9 +121,11 @@ Public Class StartupTests
         clsAppConfigSettings.WriteSetting("AdamPortName", Environment.GetEnvironmentVariable("KB_ADAM_PORT"))
         clsAppConfigSettings.WriteSetting("TagPortName", Environment.GetEnvironmentVariable("KB_RFID_PORT"))
         Dim main As frmKnockingBoxAuto_Adam = Nothing
-        Using window As New DialogAnswerer("Knocking Box     Version - ", Nothing, fill:=Sub(frm) main = DirectCast(frm, frmKnockingBoxAuto_Adam))
-            mdlStart.Main()
-        End Using
+        DialogAnswerer.OnUiThread(Sub()
+            Using window As New DialogAnswerer("Knocking Box     Version - ", Nothing, fill:=Sub(frm) main = DirectCast(frm, frmKnockingBoxAuto_Adam))
+                mdlStart.Main()
+            End Using
+                                       End Sub)
         Assert.Equal("Knocking Box     Version - 1.0.0.0", main.Text)
         Assert.Equal("RFiD Reader : " & Environment.GetEnvironmentVariable("KB_RFID_PORT"), main.lblRFiDPort.Text)
         Assert.Equal("Computer Name : " & Environment.MachineName, main.lblComputerName.Text)
