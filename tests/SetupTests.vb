@@ -1,8 +1,6 @@
-Imports System.Configuration
-
 ''' <summary>
 ''' Creates the test database once, through the program's own single-edition setup and the
-''' scripts it ships, then points the program and this test process's settings at it.
+''' scripts it ships, and points the program at it (the test process's own settings name it too).
 ''' </summary>
 Public Class DatabaseFixture
     Public Const PresetDBFilePath As String = "C:\KnockingBox\AddDBFileNameHere.mdf"
@@ -28,7 +26,6 @@ Public Class DatabaseFixture
         TablesCreated = DatabaseCreated AndAlso CreateTablesForSingle(strError, strConnection)
         ErrorMessage = strError
         ConnectionString = strConnection
-        If TablesCreated Then SetProcessSetting("ConnectionString", strConnection)
     End Sub
 
     ''' <summary>Every test class sharing the database starts from its connection.</summary>
@@ -43,15 +40,6 @@ Public Class DatabaseFixture
         If Not File.Exists(strPath) Then Throw New FileNotFoundException("Script not copied to the test output", strPath)
         Return strPath
     End Function
-
-    ' nonquerySQL, returnSQLDataset and CalculateDepreciation read this process's own appSettings.
-    Private Shared Sub SetProcessSetting(ByVal strKey As String, ByVal strValue As String)
-        Dim cfg As Configuration = ConfigurationManager.OpenExeConfiguration(ConfigurationUserLevel.None)
-        cfg.AppSettings.Settings.Remove(strKey)
-        cfg.AppSettings.Settings.Add(strKey, strValue)
-        cfg.Save(ConfigurationSaveMode.Modified)
-        ConfigurationManager.RefreshSection("appSettings")
-    End Sub
 End Class
 
 <CollectionDefinition("Database")>
