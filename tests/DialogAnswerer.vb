@@ -2,7 +2,7 @@
 ''' Answers a dialog that the program opens on the test's thread: while the dialog's modal loop runs,
 ''' a timer on that thread finds the open form whose title starts with the given one, fills its first
 ''' text box when a text is given, runs the given action on it, and clicks the named button (closes it
-''' when no button is named).
+''' when no button is named), once.
 ''' </summary>
 Friend Class DialogAnswerer
     Implements IDisposable
@@ -25,6 +25,7 @@ Friend Class DialogAnswerer
     Private Sub m_tmr_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles m_tmr.Tick
         For Each frm As Form In Application.OpenForms.Cast(Of Form).ToList()
             If frm.Visible AndAlso frm.Text.StartsWith(m_strTitle) Then
+                m_tmr.Stop()
                 Dim controls As List(Of Control) = AllControls(frm)
                 If m_strText IsNot Nothing Then controls.OfType(Of TextBox)().First().Text = m_strText
                 If m_fill IsNot Nothing Then m_fill(frm)
