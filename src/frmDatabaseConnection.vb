@@ -4,11 +4,8 @@
 ''' </summary>
 Public Class frmDatabaseConnection
 
-    Private m_strSoftwareVersion As String
-
     Public Sub New(ByVal strSoftwareVersion As String)
         InitializeComponent()
-        m_strSoftwareVersion = strSoftwareVersion
         Me.Text = Me.Text & " - " & strSoftwareVersion
     End Sub
 
