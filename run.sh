@@ -67,6 +67,7 @@ echo "Switch: echo 0111111 > $KB_ADAM_INPUTS (back to 1111111 after)"
 echo "Tag:    printf '982000123456789\\003' > $KB_RFID_READER"
 echo "Outputs (gate is output 0, warning output 1): $KB_ADAM_OUTPUTS"
 cd "$app"
-mono ValtatiaPCSKnockingbox.exe
-# A restart (Application.Restart) starts the program again in a new process.
+mono ValtatiaPCSKnockingbox.exe || true
+# A restart (Application.Restart) starts the program again in a new process, whatever the exit
+# status of the old one.
 while pgrep -f "mono.*ValtatiaPCSKnockingbox.exe" > /dev/null; do sleep 1; done

@@ -29,24 +29,33 @@ Module mdlStart
     Public g_strDisplayTime As String
     Public g_strTimeOut As String
 
+    Private m_context As ApplicationContext
+    Private WithEvents m_tmrExit As Timer
+
     Sub Main()
         LoadSettings()
         If clsGeneralMethods.ConnectToDatabase(g_strConnectionString) Then
-            Dim context As New ApplicationContext(New frmKnockingBoxAuto_Adam)
+            m_context = New ApplicationContext(New frmKnockingBoxAuto_Adam)
             ' Under Mono the quit that closing the window posts goes to the closed window and is lost,
-            ' so once the window has closed a timer ends the message loop (again after the form's own
-            ' cycle, which pumps messages itself, has returned).
-            Using tmrExit As New Timer With {.Interval = 500}
-                AddHandler tmrExit.Tick, Sub() Application.ExitThread()
-                AddHandler context.MainForm.FormClosed, Sub()
-                                                            context.MainForm = Nothing
-                                                            tmrExit.Start()
-                                                        End Sub
-                Application.Run(context)
-            End Using
+            ' and Application.Exit (and Restart) closes it without FormClosed, so once the window is
+            ' disposed a timer ends the message loop (again after the form's own cycle, which pumps
+            ' messages itself, has returned).
+            m_tmrExit = New Timer With {.Interval = 500}
+            AddHandler m_context.MainForm.Disposed, AddressOf MainForm_Disposed
+            Application.Run(m_context)
+            m_tmrExit.Dispose()
         Else
             CheckFirstTimeRun(False)
         End If
+    End Sub
+
+    Private Sub MainForm_Disposed(ByVal sender As Object, ByVal e As EventArgs)
+        m_context.MainForm = Nothing
+        m_tmrExit.Start()
+    End Sub
+
+    Private Sub m_tmrExit_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles m_tmrExit.Tick
+        Application.ExitThread()
     End Sub
 
     ''' <summary>

@@ -30,10 +30,14 @@ Module mdlStartUpCheckFirstTimeRun
                     ' and any other result is a cancel.
                     frm = New frmDatabaseConnectionLost(strText, True)
                     intResult = frm.ShowDialog()
+                    ' Disposed once closed: at the end of the process the message boxes it owned would lay
+                    ' it out again when their finalizers run.
+                    frm.Dispose()
 
                     If intResult = Windows.Forms.DialogResult.Yes Then
                         frm = New frmDatabaseConnection(gStrSoftwareVersion)
                         intResult = frm.ShowDialog()
+                        frm.Dispose()
                         ' Only No and Yes are handled here; any other result falls through and the
                         ' Sub returns without exiting.
                         If intResult = Windows.Forms.DialogResult.No Then

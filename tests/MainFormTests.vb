@@ -108,12 +108,12 @@ Friend Class RunningForm
     ' In this test process (not when the program runs alone), Mono's Application.Run does not return
     ' when the window closes inside the cycle's DoEvents loops: the quit is lost. So that the window
     ' thread that the tests share goes on, one is posted to another window of that thread.
-    Private Sub PostQuit()
+    Public Shared Sub PostQuit(ByVal hWnd As IntPtr)
         Dim asm As Reflection.Assembly = GetType(Form).Assembly
         Dim typMsg As Type = asm.GetType("System.Windows.Forms.Msg")
         Dim post As Reflection.MethodInfo = asm.GetType("System.Windows.Forms.XplatUI")?.GetMethod("PostMessage", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static, Nothing,
                                                                                                   {GetType(IntPtr), typMsg, GetType(IntPtr), GetType(IntPtr)}, Nothing)
-        post?.Invoke(Nothing, {m_hHelper, [Enum].ToObject(typMsg, &H12), IntPtr.Zero, IntPtr.Zero})
+        post?.Invoke(Nothing, {hWnd, [Enum].ToObject(typMsg, &H12), IntPtr.Zero, IntPtr.Zero})
     End Sub
 
     ''' <summary>Runs code on the window's thread and returns its result.</summary>
@@ -146,7 +146,7 @@ Friend Class RunningForm
         Do Until m_run.IsCompleted OrElse (Form.IsDisposed AndAlso sw.Elapsed.TotalSeconds > 1) OrElse sw.Elapsed > Timeout
             Thread.Sleep(50)
         Loop
-        If Not m_run.IsCompleted Then PostQuit()
+        If Not m_run.IsCompleted Then PostQuit(m_hHelper)
         CType(m_run, IAsyncResult).AsyncWaitHandle.WaitOne(Timeout)
     End Sub
 End Class

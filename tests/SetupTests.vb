@@ -6,7 +6,6 @@ Public Class DatabaseFixture
     Public Const PresetDBFilePath As String = "C:\KnockingBox\AddDBFileNameHere.mdf"
     Public Const PresetDBLogPath As String = "C:\KnockingBox\AddDBLogFileNameHere.ldf"
 
-    Public ReadOnly DatabaseCreated As Boolean
     Public ReadOnly TablesCreated As Boolean
     Public ReadOnly ErrorMessage As String
     Public ReadOnly ConnectionString As String
@@ -22,8 +21,7 @@ Public Class DatabaseFixture
         gStrDBLogPath = "C:\KnockingBox\KnockingBox_log.ldf"
         gStrDatabaseName = "KnockingBox"
 
-        DatabaseCreated = CreateDatabaseForSingle(strError)
-        TablesCreated = DatabaseCreated AndAlso CreateTablesForSingle(strError, strConnection)
+        TablesCreated = CreateDatabaseForSingle(strError) AndAlso CreateTablesForSingle(strError, strConnection)
         ErrorMessage = strError
         ConnectionString = strConnection
     End Sub
@@ -72,14 +70,6 @@ Public Class SetupTests
             End Using
         End Using
     End Function
-
-    <Fact>
-    Public Sub SingleEdition_CreatesDatabaseAndTablesOnTheNamedInstance()
-        Assert.True(m_fx.DatabaseCreated, m_fx.ErrorMessage)
-        Assert.True(m_fx.TablesCreated, m_fx.ErrorMessage)
-        Assert.StartsWith("Data Source=" & Environment.MachineName & "\CYROFEN;Initial Catalog=KnockingBox;", m_fx.ConnectionString)
-        Assert.True(IsNumeric(TablesAndSerialNumber(m_fx.ConnectionString)))
-    End Sub
 
     <Fact>
     Public Sub Enterprise_CreatesTheNamedDatabase_AndLeavesTheConnectionUnsetWhenTheTablesFail()

@@ -115,17 +115,37 @@ Public Class StartupTests
     End Sub
 
     <Fact>
-    Public Sub StartWithTheDatabaseOpensTheMainWindow()
+    Public Sub StartWithTheDatabaseOpensTheMainWindowUntilTheApplicationExits()
         m_fx.UseDatabase()
         clsAppConfigSettings.WriteSetting("ConnectionString", m_fx.ConnectionString)
         clsAppConfigSettings.WriteSetting("AdamPortName", Environment.GetEnvironmentVariable("KB_ADAM_PORT"))
         clsAppConfigSettings.WriteSetting("TagPortName", Environment.GetEnvironmentVariable("KB_RFID_PORT"))
         Dim main As frmKnockingBoxAuto_Adam = Nothing
+        Dim blnStillRunning As Boolean = False
         DialogAnswerer.OnUiThread(Sub()
-            Using window As New DialogAnswerer("Knocking Box     Version - ", Nothing, fill:=Sub(frm) main = DirectCast(frm, frmKnockingBoxAuto_Adam))
+            ' While the window's cycle runs, the program exits as Application.Restart does. Should Sub
+            ' Main go on running, the watchdog ends its message loop: the test fails, not hangs.
+            Using helper As New Control, tmrExit As New Timer With {.Interval = 1000}, watchdog As New Timer With {.Interval = 20000}
+                Dim hHelper As IntPtr = helper.Handle
+                AddHandler tmrExit.Tick, Sub()
+                                             tmrExit.Stop()
+                                             main = Application.OpenForms.OfType(Of frmKnockingBoxAuto_Adam)().FirstOrDefault()
+                                             Application.Exit()
+                                         End Sub
+                AddHandler watchdog.Tick, Sub()
+                                              watchdog.Stop()
+                                              blnStillRunning = True
+                                              RunningForm.PostQuit(hHelper)
+                                          End Sub
+                tmrExit.Start()
+                watchdog.Start()
                 mdlStart.Main()
+                ' The quit that Application.Exit posts besides would end the next test's first dialog
+                ' (the program itself ends here).
+                Application.DoEvents()
             End Using
                                        End Sub)
+        Assert.False(blnStillRunning, "Sub Main went on running after Application.Exit")
         Assert.Equal("Knocking Box     Version - 1.0.0.0", main.Text)
         Assert.Equal("RFiD Reader : " & Environment.GetEnvironmentVariable("KB_RFID_PORT"), main.lblRFiDPort.Text)
         Assert.Equal("Computer Name : " & Environment.MachineName, main.lblComputerName.Text)

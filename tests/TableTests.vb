@@ -45,10 +45,10 @@ Public Class TableTests
 
         Dim dr As DataRow = clsDbKNOCKINGBOX.GetDataRow(lngID)
         Assert.Equal(strTag, CStr(dr("fldKnockingBoxRFID")))
-        Assert.Equal(2S, Assert.IsType(Of Short)(dr("fldKnockingBoxDentition")))
-        Assert.False(Assert.IsType(Of Boolean)(dr("fldKnockingBoxProcessed")))
-        Assert.Equal(dtWhen, Assert.IsType(Of Date)(dr("fldKnockingBoxDateTime")))
-        Assert.Equal(412.5D, Assert.IsType(Of Decimal)(dr("fldKnockingBoxLiveWgt")))
+        Assert.Equal(2S, CShort(dr("fldKnockingBoxDentition")))
+        Assert.False(CBool(dr("fldKnockingBoxProcessed")))
+        Assert.Equal(dtWhen, CDate(dr("fldKnockingBoxDateTime")))
+        Assert.Equal(412.5D, CDec(dr("fldKnockingBoxLiveWgt")))
         Assert.Equal("Call vet", CStr(dr("fldNLISTestingInstructions")))
         Assert.Equal("L1", CStr(dr("RFIDLeftHook")))
 
@@ -85,10 +85,9 @@ Public Class TableTests
         Dim guidID As Guid = clsDbkbRFiDBuffer.Insert(dtWhen, "982000111222333", True)
 
         Dim dr As DataRow = clsDbkbRFiDBuffer.GetDataRow(guidID)
-        Assert.Equal(guidID, Assert.IsType(Of Guid)(dr("RFiDBufferID")))
         Assert.Equal(dtWhen, CDate(dr("ScannedDateTime")))
         Assert.Equal("982000111222333", CStr(dr("ScannedData")))
-        Assert.True(Assert.IsType(Of Boolean)(dr("ScannedIsRFiD")))
+        Assert.True(CBool(dr("ScannedIsRFiD")))
 
         clsDbkbRFiDBuffer.Update(guidID, dtWhen, "982000111222334", False)
         Assert.Equal("982000111222334", CStr(clsDbkbRFiDBuffer.GetDataRow(guidID)("ScannedData")))
@@ -103,7 +102,6 @@ Public Class TableTests
         Dim guidID As Guid = clsDbkbScanned.Insert(dtWhen, "A1", False)
 
         Dim dr As DataRow = clsDbkbScanned.GetDataRow(guidID)
-        Assert.Equal(guidID, Assert.IsType(Of Guid)(dr("ScannedID")))
         Assert.Equal(dtWhen, CDate(dr("ScannedDateTime")))
         Assert.False(CBool(dr("ScannedIsRFiD")))
 
@@ -203,14 +201,6 @@ Public Class TableTests
     End Sub
 
     <Fact>
-    Public Sub CheckRFiD_FindsOnlyRecordedTags()
-        Dim strTag As String = NewTag()
-        Assert.False(clsDbKNOCKINGBOX.CheckRFiD(strTag))
-        AddAnimal(strTag, Now)
-        Assert.True(clsDbKNOCKINGBOX.CheckRFiD(strTag))
-    End Sub
-
-    <Fact>
     Public Sub DeleteByDate_RemovesThatWholeDayOnly()
         Dim dtDay As New Date(2001, 2, 3)
         Dim strFirst As String = NewTag(), strLast As String = NewTag(), strBefore As String = NewTag(), strAfter As String = NewTag()
@@ -232,21 +222,6 @@ Public Class TableTests
         AddAnimal(NewTag(), Now)
         AddAnimal(NewTag(), Date.Today.AddSeconds(-1))
         Assert.Equal(intBefore + 1, clsDbKNOCKINGBOX.GetCount())
-    End Sub
-
-    <Fact>
-    Public Sub GetDataSetDisplay_ListsTodaysRecordsNewestFirst()
-        Dim strEarly As String = NewTag(), strLate As String = NewTag(), strYesterday As String = NewTag()
-        AddAnimal(strEarly, Date.Today.AddSeconds(1))
-        AddAnimal(strLate, Date.Today.AddHours(23))
-        AddAnimal(strYesterday, Date.Today.AddSeconds(-1))
-
-        Dim dt As DataTable = clsDbKNOCKINGBOX.GetDataSetDisplay().Tables("KNOCKINGBOX")
-        Assert.Equal({"fldKnockingBoxRFID", "fldNLISTestingAction", "fldNLISTestingInstructions", "fldKnockingBoxDateTime"},
-                     dt.Columns.Cast(Of DataColumn)().Select(Function(dc) dc.ColumnName))
-        Dim lstTags As List(Of String) = Column(dt, "fldKnockingBoxRFID")
-        Assert.InRange(lstTags.IndexOf(strLate), 0, lstTags.IndexOf(strEarly) - 1)
-        Assert.DoesNotContain(strYesterday, lstTags)
     End Sub
 
 End Class

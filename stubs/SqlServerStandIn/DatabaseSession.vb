@@ -2,7 +2,7 @@
 ' is one SQLite file (<name>.db, lower case) in the data folder; a session keeps one SQLite
 ' connection, so last_insert_rowid() answers that session's @@Identity. The T-SQL that the
 ' program and its scripts use and SQLite lacks is rewritten: TOP (n), CONVERT(DATETIME, ..., 102),
-' @@Identity, CREATE DATABASE, IDENTITY(1,1) keys, USE and SET.
+' @@Identity, CREATE DATABASE and IDENTITY(1,1) keys.
 
 Imports System.Globalization
 Imports System.IO
@@ -26,13 +26,10 @@ Friend Enum ColumnKind
     BigInt
     Int
     SmallInt
-    TinyInt
     Bit
-    Float
     [Decimal]
     DateTime
     Guid
-    Binary
 End Enum
 
 Friend Class ColumnInfo
@@ -56,15 +53,12 @@ Friend Class DatabaseSession
     Private Const RegexOptionsText As RegexOptions = RegexOptions.IgnoreCase Or RegexOptions.Singleline
 
     Private ReadOnly m_strFolder As String
-    Private ReadOnly m_strLoginDatabase As String
     Private m_strDatabase As String
     Private m_scConnection As SqliteConnection
-    Private m_blnInTransaction As Boolean
 
     Public Sub New(ByVal strFolder As String, ByVal strDatabase As String)
         m_strFolder = strFolder
         Open(strDatabase)
-        m_strLoginDatabase = m_strDatabase
     End Sub
 
     Public ReadOnly Property DatabaseName As String
@@ -86,7 +80,6 @@ Friend Class DatabaseSession
         Dim scConnection As New SqliteConnection("Data Source=" & strFile & ";Version=3;Pooling=False")
         scConnection.Open()
         RunPlain(scConnection, "PRAGMA busy_timeout = 10000")
-        If m_scConnection IsNot Nothing Then m_scConnection.Dispose()
         m_scConnection = scConnection
         m_strDatabase = strName
     End Sub
@@ -98,37 +91,12 @@ Friend Class DatabaseSession
         End Using
     End Sub
 
-    ' ---- Transactions and session state ----
-
-    Public Sub BeginTransaction()
-        If m_blnInTransaction Then Throw New StandInSqlException(50000, "A transaction is already open on this session.")
-        RunPlain(m_scConnection, "BEGIN")
-        m_blnInTransaction = True
-    End Sub
-
-    Public Sub CommitTransaction()
-        If Not m_blnInTransaction Then Throw New StandInSqlException(3902, "The COMMIT TRANSACTION request has no corresponding BEGIN TRANSACTION.")
-        m_blnInTransaction = False
-        RunPlain(m_scConnection, "COMMIT")
-    End Sub
-
-    Public Sub RollbackTransaction()
-        If Not m_blnInTransaction Then Throw New StandInSqlException(3903, "The ROLLBACK TRANSACTION request has no corresponding BEGIN TRANSACTION.")
-        m_blnInTransaction = False
-        RunPlain(m_scConnection, "ROLLBACK")
-    End Sub
-
-    ' A pooled connection starts over: back to the login database, open transaction rolled back.
-    Public Sub Reset(ByVal blnRollback As Boolean)
-        If blnRollback AndAlso m_blnInTransaction Then RollbackTransaction()
-        If m_strDatabase <> m_strLoginDatabase AndAlso Not m_blnInTransaction Then Open(m_strLoginDatabase)
+    ' BEGIN, COMMIT or ROLLBACK of the client's transaction.
+    Public Sub Run(ByVal strSql As String)
+        RunPlain(m_scConnection, strSql)
     End Sub
 
     Public Sub Close()
-        Try
-            If m_blnInTransaction Then RollbackTransaction()
-        Catch ex As Exception
-        End Try
         m_scConnection.Dispose()
     End Sub
 
@@ -146,8 +114,6 @@ Friend Class DatabaseSession
             exError = ex
         Catch ex As SqliteException
             exError = New StandInSqlException(50000, CleanMessage(ex.Message))
-        Catch ex As Exception
-            exError = New StandInSqlException(50000, ex.Message)
         End Try
         Return lstResults
     End Function
@@ -168,11 +134,6 @@ Friend Class DatabaseSession
             CreateDatabase(mDatabase.Groups(1).Value & mDatabase.Groups(2).Value)
             Return Nothing
         End If
-        If strKeyword = "USE" Then
-            Open(Regex.Match(strStatement, "^USE\s+\[?([^\]\s]+)\]?", RegexOptionsText).Groups(1).Value)
-            Return Nothing
-        End If
-        If strKeyword = "SET" Then Return Nothing ' session options of SQL Server
 
         Dim srResult As New StatementResult()
         Using scCommand As SqliteCommand = m_scConnection.CreateCommand()
@@ -205,12 +166,7 @@ Friend Class DatabaseSession
     End Function
 
     Private Sub CreateDatabase(ByVal strName As String)
-        Dim strFile As String = FileOf(strName)
-        If strFile Is Nothing Then Throw New StandInSqlException(50000, "Invalid database name '" & strName & "'.")
-        If File.Exists(strFile) OrElse strName.Equals("master", StringComparison.OrdinalIgnoreCase) Then
-            Throw New StandInSqlException(1801, "Database '" & strName & "' already exists. Choose a different database name.")
-        End If
-        Using scConnection As New SqliteConnection("Data Source=" & strFile & ";Version=3;Pooling=False")
+        Using scConnection As New SqliteConnection("Data Source=" & FileOf(strName) & ";Version=3;Pooling=False")
             scConnection.Open()
             RunPlain(scConnection, "PRAGMA user_version = 1") ' writes the file
         End Using
@@ -236,7 +192,6 @@ Friend Class DatabaseSession
             For Each aoRow As Object() In srResult.Rows
                 If aoRow(i) IsNot Nothing AndAlso Not TypeOf aoRow(i) Is DBNull Then
                     srResult.Columns(i).Kind = KindOfValue(aoRow(i))
-                    If srResult.Columns(i).Kind = ColumnKind.Decimal Then srResult.Columns(i).Precision = 38 : srResult.Columns(i).Scale = 10
                     Exit For
                 End If
             Next
@@ -251,21 +206,14 @@ Friend Class DatabaseSession
             Case "bigint", "integer" : ciColumn.Kind = ColumnKind.BigInt
             Case "int" : ciColumn.Kind = ColumnKind.Int
             Case "smallint" : ciColumn.Kind = ColumnKind.SmallInt
-            Case "tinyint" : ciColumn.Kind = ColumnKind.TinyInt
             Case "bit" : ciColumn.Kind = ColumnKind.Bit
-            Case "float", "real", "double" : ciColumn.Kind = ColumnKind.Float
-            Case "datetime", "smalldatetime", "date", "datetime2" : ciColumn.Kind = ColumnKind.DateTime
+            Case "datetime" : ciColumn.Kind = ColumnKind.DateTime
             Case "uniqueidentifier" : ciColumn.Kind = ColumnKind.Guid
-            Case "varchar", "nvarchar", "char", "nchar", "text", "ntext" : ciColumn.Kind = ColumnKind.String
-            Case "binary", "varbinary", "image", "blob" : ciColumn.Kind = ColumnKind.Binary
-            Case "decimal", "numeric"
+            Case "varchar", "nvarchar" : ciColumn.Kind = ColumnKind.String
+            Case "decimal"
                 ciColumn.Kind = ColumnKind.Decimal
-                If mType.Groups(2).Success Then ciColumn.Precision = CByte(Math.Min(38, Integer.Parse(mType.Groups(2).Value)))
-                If mType.Groups(3).Success Then ciColumn.Scale = CByte(Math.Min(CInt(ciColumn.Precision), Integer.Parse(mType.Groups(3).Value)))
-            Case "money", "smallmoney"
-                ciColumn.Kind = ColumnKind.Decimal
-                ciColumn.Precision = 19
-                ciColumn.Scale = 4
+                ciColumn.Precision = CByte(mType.Groups(2).Value)
+                ciColumn.Scale = CByte(mType.Groups(3).Value)
             Case Else
                 ciColumn.Kind = ColumnKind.String
                 ciColumn.KnownType = False
@@ -273,23 +221,18 @@ Friend Class DatabaseSession
         Return ciColumn
     End Function
 
+    ' The columns of expressions that the program reads are counts.
     Private Shared Function KindOfValue(ByVal objValue As Object) As ColumnKind
-        If TypeOf objValue Is Long OrElse TypeOf objValue Is Integer OrElse TypeOf objValue Is Short OrElse TypeOf objValue Is Byte Then Return ColumnKind.BigInt
-        If TypeOf objValue Is Boolean Then Return ColumnKind.Bit
-        If TypeOf objValue Is Double OrElse TypeOf objValue Is Single Then Return ColumnKind.Float
-        If TypeOf objValue Is Decimal Then Return ColumnKind.Decimal
-        If TypeOf objValue Is DateTime Then Return ColumnKind.DateTime
-        If TypeOf objValue Is Guid Then Return ColumnKind.Guid
-        If TypeOf objValue Is Byte() Then Return ColumnKind.Binary
+        If TypeOf objValue Is Long Then Return ColumnKind.BigInt
         Return ColumnKind.String
     End Function
 
     ' Parameter values as SQLite keeps them: integers, reals, text (datetimes as
-    ' 'yyyy-MM-dd HH:mm:ss.fff', uniqueidentifiers upper-case), blobs and NULL.
+    ' 'yyyy-MM-dd HH:mm:ss.fff', uniqueidentifiers upper-case) and NULL.
     Private Shared Function ToSqlite(ByVal objValue As Object) As Object
         If objValue Is Nothing OrElse TypeOf objValue Is DBNull Then Return DBNull.Value
         If TypeOf objValue Is Boolean Then Return If(CBool(objValue), 1L, 0L)
-        If TypeOf objValue Is Byte OrElse TypeOf objValue Is Short OrElse TypeOf objValue Is Integer OrElse TypeOf objValue Is Long Then Return Convert.ToInt64(objValue)
+        If TypeOf objValue Is Short OrElse TypeOf objValue Is Integer OrElse TypeOf objValue Is Long Then Return Convert.ToInt64(objValue)
         If TypeOf objValue Is Double OrElse TypeOf objValue Is Single OrElse TypeOf objValue Is Decimal Then Return Convert.ToDouble(objValue, CultureInfo.InvariantCulture)
         If TypeOf objValue Is DateTime OrElse TypeOf objValue Is Guid Then Return TokenWriter.ToText(objValue)
         Return objValue
@@ -300,9 +243,9 @@ Friend Class DatabaseSession
     Private Shared Function Rewrite(ByVal strStatement As String) As String
         Dim strResult As String = Regex.Replace(strStatement, "@@identity\b", "NULLIF(last_insert_rowid(), 0)", RegexOptions.IgnoreCase)
         strResult = Regex.Replace(strResult, "CONVERT\s*\(\s*DATETIME\s*,\s*'([^']*)'\s*(?:,\s*\d+\s*)?\)", AddressOf DateLiteral, RegexOptions.IgnoreCase)
-        Dim mTop As Match = Regex.Match(strResult, "^(SELECT\s+(?:DISTINCT\s+)?)TOP\s*(?:\(\s*(\d+)\s*\)|(\d+))\s*", RegexOptionsText)
+        Dim mTop As Match = Regex.Match(strResult, "^(SELECT\s+)TOP\s*\(\s*(\d+)\s*\)\s*", RegexOptionsText)
         If mTop.Success Then
-            strResult = mTop.Groups(1).Value & strResult.Substring(mTop.Length) & " LIMIT " & mTop.Groups(2).Value & mTop.Groups(3).Value
+            strResult = mTop.Groups(1).Value & strResult.Substring(mTop.Length) & " LIMIT " & mTop.Groups(2).Value
         End If
         strResult = Regex.Replace(strResult, _
             "(\[[^\]]+\]|\w+)\s+\[?\w+\]?(?:\s*\(\s*\d+\s*(?:,\s*\d+\s*)?\))?\s+IDENTITY\s*(?:\(\s*\d+\s*,\s*\d+\s*\))?(?:\s+NOT\s+NULL)?(?:\s+PRIMARY\s+KEY)?(?:\s+(?:NON)?CLUSTERED)?", _
@@ -312,46 +255,25 @@ Friend Class DatabaseSession
 
     ' The date text as stored: 'yyyy-MM-dd HH:mm:ss.fff', so that text comparisons order by time.
     Private Shared Function DateLiteral(ByVal mDate As Match) As String
-        Dim dtValue As DateTime
-        If DateTime.TryParse(mDate.Groups(1).Value, CultureInfo.InvariantCulture, DateTimeStyles.None, dtValue) Then
-            Return "'" & TokenWriter.ToText(dtValue) & "'"
-        End If
-        Return "'" & mDate.Groups(1).Value & "'"
+        Return "'" & TokenWriter.ToText(DateTime.Parse(mDate.Groups(1).Value, CultureInfo.InvariantCulture)) & "'"
     End Function
 
-    ' Splits a batch at semicolons outside strings, bracketed names and comments; comments are dropped.
+    ' Splits a batch at semicolons outside strings and bracketed names; line comments are dropped.
     Private Shared Function SplitStatements(ByVal strSql As String) As List(Of String)
         Dim lstStatements As New List(Of String)
         Dim sbCurrent As New StringBuilder()
         Dim i As Integer = 0
         While i < strSql.Length
             Dim chCurrent As Char = strSql(i)
-            Dim chNext As Char = If(i + 1 < strSql.Length, strSql(i + 1), ControlChars.NullChar)
-            If chCurrent = "-"c AndAlso chNext = "-"c Then
+            If chCurrent = "-"c AndAlso i + 1 < strSql.Length AndAlso strSql(i + 1) = "-"c Then
                 While i < strSql.Length AndAlso strSql(i) <> ControlChars.Lf
                     i += 1
                 End While
                 sbCurrent.Append(" "c)
                 Continue While
             End If
-            If chCurrent = "/"c AndAlso chNext = "*"c Then
-                Dim intEnd As Integer = strSql.IndexOf("*/", i + 2, StringComparison.Ordinal)
-                i = If(intEnd < 0, strSql.Length, intEnd + 2)
-                sbCurrent.Append(" "c)
-                Continue While
-            End If
-            If chCurrent = "'"c OrElse chCurrent = "["c OrElse chCurrent = """"c Then
-                Dim chClose As Char = If(chCurrent = "["c, "]"c, chCurrent)
-                Dim intEnd As Integer = i + 1
-                Do
-                    intEnd = strSql.IndexOf(chClose, intEnd)
-                    If intEnd < 0 Then intEnd = strSql.Length - 1 : Exit Do
-                    If intEnd + 1 < strSql.Length AndAlso strSql(intEnd + 1) = chClose Then
-                        intEnd += 2 ' doubled quote inside the text
-                    Else
-                        Exit Do
-                    End If
-                Loop
+            If chCurrent = "'"c OrElse chCurrent = "["c Then
+                Dim intEnd As Integer = strSql.IndexOf(If(chCurrent = "["c, "]"c, chCurrent), i + 1)
                 sbCurrent.Append(strSql, i, intEnd - i + 1)
                 i = intEnd + 1
                 Continue While

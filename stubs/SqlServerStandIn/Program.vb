@@ -25,15 +25,10 @@ Module Program
         Dim tlListener As New TcpListener(IPAddress.Loopback, intPort)
         tlListener.Start()
 
-        Dim ucBrowser As UdpClient = Nothing
-        Try
-            ucBrowser = New UdpClient(New IPEndPoint(IPAddress.Loopback, 1434))
-            Dim thBrowser As New Thread(Sub() RunBrowser(ucBrowser, intPort))
-            thBrowser.IsBackground = True
-            thBrowser.Start()
-        Catch ex As SocketException
-            Console.Error.WriteLine("Browser port 1434 not available: " & ex.Message)
-        End Try
+        Dim ucBrowser As New UdpClient(New IPEndPoint(IPAddress.Loopback, 1434))
+        Dim thBrowser As New Thread(Sub() RunBrowser(ucBrowser, intPort))
+        thBrowser.IsBackground = True
+        thBrowser.Start()
 
         Console.WriteLine("ready")
         Console.Out.Flush()
@@ -49,35 +44,24 @@ Module Program
         Loop
     End Function
 
-    ' SQL Server Resolution Protocol: CLNT_UCAST_INST (0x04) names one instance,
-    ' CLNT_BCAST_EX/CLNT_UCAST_EX (0x02/0x03) ask for all; the answer is SVR_RESP (0x05).
+    ' SQL Server Resolution Protocol: CLNT_UCAST_INST (0x04) names one instance; the answer is
+    ' SVR_RESP (0x05).
     Private Sub RunBrowser(ByVal ucBrowser As UdpClient, ByVal intPort As Integer)
         Do
-            Try
-                Dim epFrom As New IPEndPoint(IPAddress.Any, 0)
-                Dim abRequest As Byte() = ucBrowser.Receive(epFrom)
-                If abRequest.Length = 0 Then Continue Do
-                Dim blnAnswer As Boolean = False
-                If abRequest(0) = 4 Then
-                    Dim strName As String = Encoding.ASCII.GetString(abRequest, 1, abRequest.Length - 1).TrimEnd(Chr(0))
-                    blnAnswer = String.Equals(strName, InstanceName, StringComparison.OrdinalIgnoreCase)
-                ElseIf abRequest(0) = 2 OrElse abRequest(0) = 3 Then
-                    blnAnswer = True
-                End If
-                If blnAnswer Then
-                    Dim strInfo As String = "ServerName;" & Environment.MachineName & ";InstanceName;" & InstanceName & _
-                        ";IsClustered;No;Version;11.0.0.0;tcp;" & intPort.ToString() & ";;"
-                    Dim abInfo As Byte() = Encoding.ASCII.GetBytes(strInfo)
-                    Dim abResponse(abInfo.Length + 2) As Byte
-                    abResponse(0) = 5
-                    abResponse(1) = CByte(abInfo.Length And &HFF)
-                    abResponse(2) = CByte(abInfo.Length >> 8)
-                    Array.Copy(abInfo, 0, abResponse, 3, abInfo.Length)
-                    ucBrowser.Send(abResponse, abResponse.Length, epFrom)
-                End If
-            Catch ex As SocketException
-                ' A client that went away before the answer: keep serving.
-            End Try
+            Dim epFrom As New IPEndPoint(IPAddress.Any, 0)
+            Dim abRequest As Byte() = ucBrowser.Receive(epFrom)
+            Dim strName As String = Encoding.ASCII.GetString(abRequest, 1, abRequest.Length - 1).TrimEnd(Chr(0))
+            If abRequest(0) = 4 AndAlso String.Equals(strName, InstanceName, StringComparison.OrdinalIgnoreCase) Then
+                Dim strInfo As String = "ServerName;" & Environment.MachineName & ";InstanceName;" & InstanceName & _
+                    ";IsClustered;No;Version;11.0.0.0;tcp;" & intPort.ToString() & ";;"
+                Dim abInfo As Byte() = Encoding.ASCII.GetBytes(strInfo)
+                Dim abResponse(abInfo.Length + 2) As Byte
+                abResponse(0) = 5
+                abResponse(1) = CByte(abInfo.Length And &HFF)
+                abResponse(2) = CByte(abInfo.Length >> 8)
+                Array.Copy(abInfo, 0, abResponse, 3, abInfo.Length)
+                ucBrowser.Send(abResponse, abResponse.Length, epFrom)
+            End If
         Loop
     End Sub
 

@@ -1,6 +1,6 @@
 ' Part of the stand-in for SQL Server: one client connection speaking TDS 7.4 (MS-TDS) the way
 ' System.Data.SqlClient uses it: PRELOGIN (no encryption), LOGIN7, SQL batches, RPC calls of
-' sp_executesql, transaction-manager requests and attention. The statements run in a
+' sp_executesql and transaction-manager requests. The statements run in a
 ' DatabaseSession (SQLite); results go back as COLMETADATA, ROW, DONE and ERROR tokens.
 
 Imports System.IO
@@ -39,12 +39,6 @@ Friend Class TdsSession
                     Case 1 : HandleBatch(abPayload, bytStatus)
                     Case 3 : HandleRpc(abPayload, bytStatus)
                     Case 14 : HandleTransaction(abPayload, bytStatus)
-                    Case 6
-                        ' Attention: every request is answered in full before the next is read,
-                        ' so there is nothing left to cancel; acknowledge it.
-                        Dim twAttn As New TokenWriter()
-                        twAttn.Done(&HFD, &H20, 0, 0)
-                        Send(twAttn)
                     Case Else
                         Exit Do
                 End Select
@@ -146,8 +140,7 @@ Friend Class TdsSession
         Dim intPacketSize As Integer = BitConverter.ToInt32(abPayload, 8)
         Dim intDbOffset As Integer = BitConverter.ToUInt16(abPayload, 68)
         Dim intDbLength As Integer = BitConverter.ToUInt16(abPayload, 70)
-        Dim strDatabase As String = "master"
-        If intDbLength > 0 Then strDatabase = Encoding.Unicode.GetString(abPayload, intDbOffset, intDbLength * 2)
+        Dim strDatabase As String = Encoding.Unicode.GetString(abPayload, intDbOffset, intDbLength * 2)
 
         Dim tw As New TokenWriter()
         Try
@@ -170,51 +163,37 @@ Friend Class TdsSession
     Private Sub HandleBatch(ByVal abPayload As Byte(), ByVal bytStatus As Byte)
         Dim tw As New TokenWriter()
         ResetIfAsked(bytStatus, tw)
-        Dim intStart As Integer = AllHeadersLength(abPayload)
+        Dim intStart As Integer = BitConverter.ToInt32(abPayload, 0) ' ALL_HEADERS
         Dim strSql As String = Encoding.Unicode.GetString(abPayload, intStart, abPayload.Length - intStart)
         RunStatements(tw, strSql, New Dictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase), False)
         Send(tw)
     End Sub
 
-    ' RPC: only sp_executesql (procedure id 10 or by name): statement, declarations, parameters.
+    ' RPC: sp_executesql (procedure id 10), the only one SqlClient calls here: statement,
+    ' declarations, parameters.
     Private Sub HandleRpc(ByVal abPayload As Byte(), ByVal bytStatus As Byte)
         Dim tw As New TokenWriter()
         ResetIfAsked(bytStatus, tw)
-        Dim prReader As New PayloadReader(abPayload, AllHeadersLength(abPayload))
-        Dim intNameLength As Integer = prReader.U16()
-        Dim blnExecuteSql As Boolean
-        If intNameLength = &HFFFF Then
-            blnExecuteSql = (prReader.U16() = 10)
-        Else
-            blnExecuteSql = prReader.Unicode(intNameLength).EndsWith("sp_executesql", StringComparison.OrdinalIgnoreCase)
-        End If
-        prReader.U16() ' option flags
+        Dim prReader As New PayloadReader(abPayload, BitConverter.ToInt32(abPayload, 0))
+        prReader.Bytes(6) ' &HFFFF, the procedure id, option flags
 
         Dim lstValues As New List(Of Object)
         Dim dctParams As New Dictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase)
         Dim strMissing As String = Nothing
-        Try
-            While prReader.Position < abPayload.Length
-                Dim strName As String = prReader.Unicode(prReader.B())
-                Dim bytFlags As Byte = prReader.B()
-                Dim objValue As Object = ReadParameterValue(prReader)
-                If lstValues.Count < 2 AndAlso strName.Length = 0 Then
-                    lstValues.Add(objValue)
-                Else
-                    ' fDefaultValue: the client had no value for this parameter.
-                    If (bytFlags And 2) <> 0 AndAlso strMissing Is Nothing Then strMissing = strName
-                    dctParams(strName) = objValue
-                End If
-            End While
-        Catch ex As NotSupportedException
-            WriteError(tw, 50000, ex.Message, True)
-            Send(tw)
-            Return
-        End Try
+        While prReader.Position < abPayload.Length
+            Dim strName As String = prReader.Unicode(prReader.B())
+            Dim bytFlags As Byte = prReader.B()
+            Dim objValue As Object = ReadParameterValue(prReader)
+            If lstValues.Count < 2 AndAlso strName.Length = 0 Then
+                lstValues.Add(objValue)
+            Else
+                ' fDefaultValue: the client had no value for this parameter.
+                If (bytFlags And 2) <> 0 AndAlso strMissing Is Nothing Then strMissing = strName
+                dctParams(strName) = objValue
+            End If
+        End While
 
-        If Not blnExecuteSql OrElse lstValues.Count = 0 Then
-            WriteError(tw, 2812, "Only sp_executesql is supported by this server.", True)
-        ElseIf strMissing IsNot Nothing Then
+        If strMissing IsNot Nothing Then
             WriteError(tw, 8178, "The parameterized query '(" & If(lstValues.Count > 1, CStr(lstValues(1)), "") & ")" & _
                 CStr(lstValues(0)) & "' expects the parameter '" & strMissing & "', which was not supplied.", True)
         Else
@@ -226,46 +205,32 @@ Friend Class TdsSession
     Private Sub HandleTransaction(ByVal abPayload As Byte(), ByVal bytStatus As Byte)
         Dim tw As New TokenWriter()
         ResetIfAsked(bytStatus, tw)
-        Dim prReader As New PayloadReader(abPayload, AllHeadersLength(abPayload))
-        Dim intRequest As Integer = prReader.U16()
-        Try
-            Select Case intRequest
-                Case 5 ' TM_BEGIN_XACT
-                    m_dbSession.BeginTransaction()
-                    m_lngTransactionId += 1
-                    tw.EnvChangeBytes(8, BitConverter.GetBytes(m_lngTransactionId), New Byte() {})
-                Case 7 ' TM_COMMIT_XACT
-                    m_dbSession.CommitTransaction()
-                    tw.EnvChangeBytes(9, New Byte() {}, BitConverter.GetBytes(m_lngTransactionId))
-                Case 8 ' TM_ROLLBACK_XACT
-                    m_dbSession.RollbackTransaction()
-                    tw.EnvChangeBytes(10, New Byte() {}, BitConverter.GetBytes(m_lngTransactionId))
-                Case Else
-                    Throw New StandInSqlException(50000, "Transaction request " & intRequest & " is not supported by this server.")
-            End Select
-            tw.Done(&HFD, 0, 0, 0)
-        Catch ex As StandInSqlException
-            WriteError(tw, ex.Number, ex.Message, False)
-        End Try
+        Select Case BitConverter.ToUInt16(abPayload, BitConverter.ToInt32(abPayload, 0))
+            Case 5 ' TM_BEGIN_XACT
+                m_dbSession.Run("BEGIN")
+                m_lngTransactionId += 1
+                tw.EnvChangeBytes(8, BitConverter.GetBytes(m_lngTransactionId), New Byte() {})
+            Case 7 ' TM_COMMIT_XACT
+                m_dbSession.Run("COMMIT")
+                tw.EnvChangeBytes(9, New Byte() {}, BitConverter.GetBytes(m_lngTransactionId))
+            Case 8 ' TM_ROLLBACK_XACT
+                m_dbSession.Run("ROLLBACK")
+                tw.EnvChangeBytes(10, New Byte() {}, BitConverter.GetBytes(m_lngTransactionId))
+        End Select
+        tw.Done(&HFD, 0, 0, 0)
         Send(tw)
     End Sub
 
-    ' RESETCONNECTION (0x08) / RESETCONNECTIONSKIPTRAN (0x10): a pooled connection is reused.
+    ' RESETCONNECTION (0x08): a pooled connection is reused; acknowledged.
     Private Sub ResetIfAsked(ByVal bytStatus As Byte, ByVal tw As TokenWriter)
-        If (bytStatus And &H18) = 0 Then Return
-        m_dbSession.Reset((bytStatus And &H8) <> 0)
-        tw.EnvChangeBytes(18, New Byte() {}, New Byte() {})
+        If (bytStatus And &H8) <> 0 Then tw.EnvChangeBytes(18, New Byte() {}, New Byte() {})
     End Sub
 
     ' ---- Results ----
 
     Private Sub RunStatements(ByVal tw As TokenWriter, ByVal strSql As String, ByVal dctParams As Dictionary(Of String, Object), ByVal blnRpc As Boolean)
-        Dim strDatabaseBefore As String = m_dbSession.DatabaseName
         Dim exError As StandInSqlException = Nothing
         Dim lstResults As List(Of StatementResult) = m_dbSession.Execute(strSql, dctParams, exError)
-        If m_dbSession.DatabaseName <> strDatabaseBefore Then
-            tw.EnvChangeString(1, m_dbSession.DatabaseName, strDatabaseBefore)
-        End If
 
         Dim bytDone As Byte = CByte(If(blnRpc, &HFF, &HFD))
         For i As Integer = 0 To lstResults.Count - 1
@@ -304,18 +269,11 @@ Friend Class TdsSession
 
     ' ---- Request parsing ----
 
-    Private Shared Function AllHeadersLength(ByVal abPayload As Byte()) As Integer
-        If abPayload.Length < 4 Then Return 0
-        Dim intLength As Integer = BitConverter.ToInt32(abPayload, 0)
-        If intLength < 4 OrElse intLength > abPayload.Length Then Return 0
-        Return intLength
-    End Function
-
     ' One parameter value: TYPE_INFO, then the value; DBNull.Value for NULL.
     Private Shared Function ReadParameterValue(ByVal pr As PayloadReader) As Object
         Dim bytType As Byte = pr.B()
         Select Case bytType
-            Case &H26, &H68, &H6D, &H6E, &H6F, &H24 ' INTN, BITN, FLTN, MONEYN, DATETIMN, GUID
+            Case &H26, &H68, &H6D, &H6F, &H24 ' INTN, BITN, FLTN, DATETIMN, GUID
                 pr.B()
                 Dim intLength As Integer = pr.B()
                 If intLength = 0 Then Return DBNull.Value
@@ -323,27 +281,19 @@ Friend Class TdsSession
                 Select Case bytType
                     Case &H26
                         Select Case intLength
-                            Case 1 : Return abValue(0)
                             Case 2 : Return BitConverter.ToInt16(abValue, 0)
                             Case 4 : Return BitConverter.ToInt32(abValue, 0)
                             Case Else : Return BitConverter.ToInt64(abValue, 0)
                         End Select
                     Case &H68 : Return abValue(0) <> 0
-                    Case &H6D : Return If(intLength = 4, CDbl(BitConverter.ToSingle(abValue, 0)), BitConverter.ToDouble(abValue, 0))
-                    Case &H6E
-                        If intLength = 4 Then Return CDec(BitConverter.ToInt32(abValue, 0)) / 10000D
-                        Dim lngMoney As Long = (CLng(BitConverter.ToInt32(abValue, 0)) << 32) Or BitConverter.ToUInt32(abValue, 4)
-                        Return CDec(lngMoney) / 10000D
+                    Case &H6D : Return BitConverter.ToDouble(abValue, 0)
                     Case &H6F
-                        If intLength = 4 Then
-                            Return New DateTime(1900, 1, 1).AddDays(BitConverter.ToUInt16(abValue, 0)).AddMinutes(BitConverter.ToUInt16(abValue, 2))
-                        End If
                         Dim lngTicks300 As Long = BitConverter.ToUInt32(abValue, 4)
                         Return New DateTime(1900, 1, 1).AddDays(BitConverter.ToInt32(abValue, 0)).AddTicks(lngTicks300 * 10000000L \ 300L)
                     Case Else
                         Return New Guid(abValue)
                 End Select
-            Case &H6A, &H6C ' DECIMALN, NUMERICN
+            Case &H6C ' NUMERICN
                 pr.B()
                 pr.B()
                 Dim bytScale As Byte = pr.B()
@@ -354,33 +304,12 @@ Friend Class TdsSession
                 Array.Copy(pr.Bytes(intLength - 1), abMagnitude, intLength - 1)
                 Return New Decimal(BitConverter.ToInt32(abMagnitude, 0), BitConverter.ToInt32(abMagnitude, 4), _
                     BitConverter.ToInt32(abMagnitude, 8), Not blnPositive, bytScale)
-            Case &HA7, &HAF, &HE7, &HEF, &HA5, &HAD ' (N)(VAR)CHAR, (VAR)BINARY
-                Dim intMax As Integer = pr.U16()
-                If bytType <> &HA5 AndAlso bytType <> &HAD Then pr.Bytes(5) ' collation
-                Dim abValue As Byte()
-                If intMax = &HFFFF Then
-                    abValue = pr.Plp()
-                Else
-                    Dim intLength As Integer = pr.U16()
-                    abValue = If(intLength = &HFFFF, Nothing, pr.Bytes(intLength))
-                End If
-                If abValue Is Nothing Then Return DBNull.Value
-                Select Case bytType
-                    Case &HE7, &HEF : Return Encoding.Unicode.GetString(abValue)
-                    Case &HA7, &HAF : Return s_encAnsi.GetString(abValue)
-                    Case Else : Return abValue
-                End Select
-            Case &H63, &H23, &H22 ' NTEXT, TEXT, IMAGE: 4-byte lengths
-                pr.Bytes(4)
-                If bytType <> &H22 Then pr.Bytes(5) ' collation
-                Dim intLength As Integer = BitConverter.ToInt32(pr.Bytes(4), 0)
-                If intLength = -1 Then Return DBNull.Value
+            Case &HA7, &HE7 ' VARCHAR, NVARCHAR
+                pr.Bytes(7) ' maximum length, collation
+                Dim intLength As Integer = pr.U16()
+                If intLength = &HFFFF Then Return DBNull.Value
                 Dim abValue As Byte() = pr.Bytes(intLength)
-                Select Case bytType
-                    Case &H63 : Return Encoding.Unicode.GetString(abValue)
-                    Case &H23 : Return s_encAnsi.GetString(abValue)
-                    Case Else : Return abValue
-                End Select
+                Return If(bytType = &HE7, Encoding.Unicode.GetString(abValue), s_encAnsi.GetString(abValue))
             Case Else
                 Throw New NotSupportedException("Parameter type 0x" & bytType.ToString("X2") & " is not supported by this server.")
         End Select
@@ -417,18 +346,5 @@ Friend Class PayloadReader
 
     Public Function Unicode(ByVal intChars As Integer) As String
         Return Encoding.Unicode.GetString(Bytes(intChars * 2))
-    End Function
-
-    ' Partially length-prefixed value: total length (8 bytes), then chunks ended by a 0 chunk.
-    Public Function Plp() As Byte()
-        Dim lngTotal As Long = BitConverter.ToInt64(Bytes(8), 0)
-        If lngTotal = -1 Then Return Nothing
-        Dim msValue As New MemoryStream()
-        Do
-            Dim intChunk As Integer = BitConverter.ToInt32(Bytes(4), 0)
-            If intChunk = 0 Then Exit Do
-            msValue.Write(Bytes(intChunk), 0, intChunk)
-        Loop
-        Return msValue.ToArray()
     End Function
 End Class

@@ -40,7 +40,6 @@ Friend Class TokenWriter
 
     ' Text with a one-byte length in characters.
     Public Sub BVarChar(ByVal strValue As String)
-        If strValue.Length > 255 Then strValue = strValue.Substring(0, 255)
         B(CByte(strValue.Length))
         Bytes(Encoding.Unicode.GetBytes(strValue))
     End Sub
@@ -80,7 +79,6 @@ Friend Class TokenWriter
     End Sub
 
     Public Sub ErrorToken(ByVal intNumber As Integer, ByVal bytClass As Byte, ByVal strMessage As String)
-        If strMessage.Length > 2000 Then strMessage = strMessage.Substring(0, 2000)
         Dim strServer As String = Program.InstanceName
         B(&HAA)
         U16(4 + 1 + 1 + 2 + 2 * strMessage.Length + 1 + 2 * strServer.Length + 1 + 4)
@@ -109,13 +107,10 @@ Friend Class TokenWriter
                 Case ColumnKind.BigInt : B(&H26) : B(8)
                 Case ColumnKind.Int : B(&H26) : B(4)
                 Case ColumnKind.SmallInt : B(&H26) : B(2)
-                Case ColumnKind.TinyInt : B(&H26) : B(1)
                 Case ColumnKind.Bit : B(&H68) : B(1)
-                Case ColumnKind.Float : B(&H6D) : B(8)
                 Case ColumnKind.Decimal : B(&H6A) : B(DecimalLength(ciColumn.Precision)) : B(ciColumn.Precision) : B(ciColumn.Scale)
                 Case ColumnKind.DateTime : B(&H6F) : B(8)
                 Case ColumnKind.Guid : B(&H24) : B(16)
-                Case ColumnKind.Binary : B(&HA5) : U16(8000)
                 Case Else : B(&HE7) : U16(2 * MaxStringChars) : Bytes(Collation)
             End Select
             BVarChar(ciColumn.Name)
@@ -129,19 +124,11 @@ Friend Class TokenWriter
             Dim objValue As Object = aoValues(i)
             Dim blnNull As Boolean = (objValue Is Nothing OrElse TypeOf objValue Is DBNull)
             Select Case ciColumn.Kind
-                Case ColumnKind.String, ColumnKind.Binary
+                Case ColumnKind.String
                     If blnNull Then
                         U16(&HFFFF)
                     Else
-                        Dim abValue As Byte()
-                        If ciColumn.Kind = ColumnKind.Binary AndAlso TypeOf objValue Is Byte() Then
-                            abValue = DirectCast(objValue, Byte())
-                        Else
-                            Dim strValue As String = ToText(objValue)
-                            If strValue.Length > MaxStringChars Then strValue = strValue.Substring(0, MaxStringChars)
-                            abValue = Encoding.Unicode.GetBytes(strValue)
-                        End If
-                        If abValue.Length > 8000 Then ReDim Preserve abValue(7999)
+                        Dim abValue As Byte() = Encoding.Unicode.GetBytes(ToText(objValue))
                         U16(abValue.Length)
                         Bytes(abValue)
                     End If
@@ -161,22 +148,12 @@ Friend Class TokenWriter
             Case ColumnKind.BigInt : B(8) : I64(Convert.ToInt64(objValue, ciInvariant))
             Case ColumnKind.Int : B(4) : I32(Convert.ToInt32(objValue, ciInvariant))
             Case ColumnKind.SmallInt : B(2) : U16(Convert.ToInt16(objValue, ciInvariant))
-            Case ColumnKind.TinyInt : B(1) : B(Convert.ToByte(objValue, ciInvariant))
             Case ColumnKind.Bit : B(1) : B(CByte(If(Convert.ToBoolean(objValue, ciInvariant), 1, 0)))
-            Case ColumnKind.Float : B(8) : Bytes(BitConverter.GetBytes(Convert.ToDouble(objValue, ciInvariant)))
-            Case ColumnKind.Guid
-                B(16)
-                Bytes(If(TypeOf objValue Is Guid, DirectCast(objValue, Guid), New Guid(ToText(objValue))).ToByteArray())
+            Case ColumnKind.Guid : B(16) : Bytes(DirectCast(objValue, Guid).ToByteArray())
             Case ColumnKind.DateTime
-                Dim dtValue As DateTime
-                If TypeOf objValue Is String Then
-                    dtValue = DateTime.Parse(CStr(objValue), ciInvariant)
-                Else
-                    dtValue = Convert.ToDateTime(objValue, ciInvariant)
-                End If
+                Dim dtValue As DateTime = Convert.ToDateTime(objValue, ciInvariant)
                 ' Days since 1900-01-01 and three-hundredths of a second since midnight.
                 Dim lngTicks300 As Long = CLng(Math.Round(dtValue.TimeOfDay.Ticks * 3.0 / 100000.0))
-                If lngTicks300 >= 25920000L Then lngTicks300 = 25919999L
                 B(8)
                 I32((dtValue.Date - New DateTime(1900, 1, 1)).Days)
                 I32(CInt(lngTicks300))
@@ -206,7 +183,6 @@ Friend Class TokenWriter
     Public Shared Function ToText(ByVal objValue As Object) As String
         If TypeOf objValue Is DateTime Then Return DirectCast(objValue, DateTime).ToString("yyyy-MM-dd HH:mm:ss.fff", CultureInfo.InvariantCulture)
         If TypeOf objValue Is Guid Then Return DirectCast(objValue, Guid).ToString("D").ToUpperInvariant()
-        If TypeOf objValue Is Byte() Then Return Encoding.UTF8.GetString(DirectCast(objValue, Byte()))
         Return Convert.ToString(objValue, CultureInfo.InvariantCulture)
     End Function
 
