@@ -1,8 +1,8 @@
 # Stand-ins for the station's devices, to be SOURCED (bash) by a run script:
 #   . stubs/devices.sh FOLDER      starts them, with their files in FOLDER
 #   devices_stop                   stops them
-# It builds nothing: the ADAM-4050 simulator must be built (stubs/Adam4050Sim, or ADAM_SIM_EXE names
-# its .exe) and the pseudo-terminal shim too (stubs/ptyshim/ptyshim.so, or PTYSHIM_SO names it).
+# It builds nothing: the ADAM-4050 simulator (stubs/Adam4050Sim) and the pseudo-terminal shim
+# (stubs/ptyshim/ptyshim.so) must be built.
 # - ADAM-4050 module: a socat pseudo-terminal pair; the simulator answers on one end, the program
 #   opens the other (KB_ADAM_PORT). Inputs: write one line of 0/1 characters, input 0 first, to
 #   KB_ADAM_INPUTS (starts as 1111111). Outputs: KB_ADAM_OUTPUTS holds one line of 8 0/1
@@ -14,10 +14,10 @@
 
 _kb_stubs="$(cd "$(dirname "${BASH_SOURCE[0]}")" && pwd)"
 _kb_dir="$(mkdir -p "$1" && cd "$1" && pwd)"
-_kb_sim="${ADAM_SIM_EXE:-$(ls "$_kb_stubs"/Adam4050Sim/bin/*/net48/Adam4050Sim.exe 2>/dev/null | head -n 1)}"
+_kb_sim="$(ls "$_kb_stubs"/Adam4050Sim/bin/*/net48/Adam4050Sim.exe 2>/dev/null | head -n 1)"
 _kb_pids=()
 
-export LD_PRELOAD="${PTYSHIM_SO:-$_kb_stubs/ptyshim/ptyshim.so}"
+export LD_PRELOAD="$_kb_stubs/ptyshim/ptyshim.so"
 export PATH="$_kb_stubs:$PATH"
 export KB_SHUTDOWN_LOG="$_kb_dir/shutdown.log"
 export KB_ADAM_INPUTS="$_kb_dir/adam-inputs.txt"

@@ -33,7 +33,7 @@ Module Adam4050Sim
         End Using
     End Sub
 
-    ' The answer to one command, or Nothing for a command to another address.
+    ' The answer to one command, or Nothing for any other.
     Private Function Answer(ByVal command As String, ByVal inputsFile As String, ByVal outputsFile As String) As String
         If command = "$016" Then
             Return "!" & m_outputs.ToString("X2") & ReadInputs(inputsFile).ToString("X2") & "00"
@@ -48,7 +48,6 @@ Module Adam4050Sim
             End If
             Return ">"
         End If
-        If command.StartsWith("$01") OrElse command.StartsWith("#01") Then Return "?01"
         Return Nothing
     End Function
 

@@ -51,7 +51,7 @@ Namespace Infragistics.Win
         Public Property TextTrimming As TextTrimming
         ' "Left", "Center", "Right" (empty: default, left)
         Public Property TextHAlignAsString As String = ""
-        ' "Top", "Middle", "Bottom" (empty: default, top)
+        ' "Top", "Middle" (empty: default, top)
         Public Property TextVAlignAsString As String = ""
 
         ' The alignment as a Windows Forms ContentAlignment.
@@ -63,10 +63,6 @@ Namespace Infragistics.Win
                     If h = "center" Then Return Drawing.ContentAlignment.MiddleCenter
                     If h = "right" Then Return Drawing.ContentAlignment.MiddleRight
                     Return Drawing.ContentAlignment.MiddleLeft
-                Case "bottom"
-                    If h = "center" Then Return Drawing.ContentAlignment.BottomCenter
-                    If h = "right" Then Return Drawing.ContentAlignment.BottomRight
-                    Return Drawing.ContentAlignment.BottomLeft
                 Case Else
                     If h = "center" Then Return Drawing.ContentAlignment.TopCenter
                     If h = "right" Then Return Drawing.ContentAlignment.TopRight
