@@ -36,8 +36,8 @@ Friend Class ColumnInfo
     Public Name As String
     Public Kind As ColumnKind
     Public KnownType As Boolean
-    Public Precision As Byte = 18
-    Public Scale As Byte = 0
+    Public Precision As Byte
+    Public Scale As Byte
 End Class
 
 Friend Class StatementResult
@@ -110,8 +110,6 @@ Friend Class DatabaseSession
                 Dim srResult As StatementResult = ExecuteStatement(strStatement, dctParams)
                 If srResult IsNot Nothing Then lstResults.Add(srResult)
             Next
-        Catch ex As StandInSqlException
-            exError = ex
         Catch ex As SqliteException
             exError = New StandInSqlException(50000, CleanMessage(ex.Message))
         End Try
