@@ -506,6 +506,7 @@ Partial Friend NotInheritable Class clsDbKNOCKINGBOX
     Friend Shared Function GetDataTableSort(ByVal strOrderBy As String) As DataTable
 
         Try
+            CheckOrderByClause(strOrderBy)
 
             Dim cSQL As String =
                 "SELECT [fldKnockingBoxID], [fldKnockingBoxRFID], [fldKnockingBoxSex], [fldKnockingBoxDentition], [fldKnockingBoxEarTag], [fldKnockingBoxNotes]," & _
@@ -607,6 +608,7 @@ Partial Friend NotInheritable Class clsDbKNOCKINGBOX
         Dim lstCriteria As New List(Of String)
 
         Try
+            CheckOrderByClause(strOrderBy)
 
             cSQL =
                 "SELECT [fldKnockingBoxID], [fldKnockingBoxRFID], [fldKnockingBoxSex], [fldKnockingBoxDentition], [fldKnockingBoxEarTag], [fldKnockingBoxNotes]," & _

@@ -892,6 +892,11 @@ Partial Friend NotInheritable Class clsDbKNOCKINGBOX
 				Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
 			End If
 		Next
+		' Each comma-separated item is one name with an optional ASC or DESC, so no further words
+		' (another statement) can follow a column name.
+		If Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*([\w\[\]\.]+(\s+(ASC|DESC))?(\s*,\s*[\w\[\]\.]+(\s+(ASC|DESC))?)*)?\s*$", System.Text.RegularExpressions.RegexOptions.IgnoreCase) Then
+			Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
+		End If
 
 	End Sub
 

@@ -14,6 +14,7 @@ Partial Friend NotInheritable Class clsDbKNOCKINGBOX
             ByVal scConnection As SqlConnection, _
             ByVal ParamArray aspParams() As SqlParameter) As DataSet
         Try
+            CheckOrderByClause(strOrderBy)
             Dim strSQL As String
             Dim spThisParam As SqlParameter
             Dim aryWhere As New List(Of String)
@@ -122,6 +123,7 @@ Partial Friend NotInheritable Class clsDbKNOCKINGBOX
             ByVal scConnection As SqlConnection, _
             ByVal ParamArray aspParams() As SqlParameter) As DataSet
         Try
+            CheckOrderByClause(strOrderBy)
             Dim strSQL As String
             Dim spThisParam As SqlParameter
             Dim aryWhere As New List(Of String)
@@ -197,6 +199,7 @@ Partial Friend NotInheritable Class clsDbKNOCKINGBOX
             ByVal scConnection As SqlConnection, _
             ByVal lngfldKnockingBoxID As Long) As DataSet
         Try
+            CheckOrderByClause(strOrderBy)
             Dim strSQL As String
 
             strSQL = "SELECT [fldKnockingBoxID], [fldKnockingBoxRFID], [fldKnockingBoxSex], [fldKnockingBoxDentition], [fldKnockingBoxEarTag], [fldKnockingBoxNotes], [fldKnockingBoxProcessed], [fldNLISException], [fldNLISTestingAction], [fldNLISTestingInstructions], [fldKnockingBoxDateTime], [fldKnockingBoxLiveWgt], [RFIDRightHook], [RFIDLeftHook] FROM [KNOCKINGBOX] WHERE [fldKnockingBoxID] = @fldKnockingBoxID ORDER BY " & strOrderBy
@@ -535,6 +538,7 @@ Partial Friend NotInheritable Class clsDbKNOCKINGBOX
             ByVal stTransaction As SqlTransaction) As DataTable
         Dim dtReturn As DataTable
         Try
+            CheckOrderByClause(strOrderBy)
             Dim strSQL As String
 
             strSQL = "SELECT [fldKnockingBoxID], [fldKnockingBoxRFID], [fldKnockingBoxSex], [fldKnockingBoxDentition], [fldKnockingBoxEarTag], [fldKnockingBoxNotes], [fldKnockingBoxProcessed], [fldNLISException], [fldNLISTestingAction], [fldNLISTestingInstructions], [fldKnockingBoxDateTime], [fldKnockingBoxLiveWgt], [RFIDRightHook], [RFIDLeftHook] FROM [KNOCKINGBOX] ORDER BY " & strOrderBy

@@ -98,6 +98,7 @@ Partial Friend NotInheritable Class clsDbKNOCKINGBOX
 	Friend Shared Function GetDataTableSort(strOrderBy As String, scConnection As SqlClient.SqlConnection, stTransaction As SqlClient.SqlTransaction, ParamArray aspParams As SqlClient.SqlParameter()) As DataTable
 		' Same filter as GetDataTable with parameters, plus a caller-supplied ORDER BY.
 		Try
+			CheckOrderByClause(strOrderBy)
 			Dim sqSelect As String
 			Dim alColumnNames As New List(Of String)
 			sqSelect = "SELECT [fldKnockingBoxID], " &
@@ -240,6 +241,7 @@ Partial Friend NotInheritable Class clsDbKNOCKINGBOX
 	Friend Shared Function GetDataTableLikeSort(strOrderBy As String, scConnection As SqlClient.SqlConnection, stTransaction As SqlClient.SqlTransaction, ParamArray aspParams As SqlClient.SqlParameter()) As DataTable
 		' LIKE filter as in GetDataTableLike, plus a caller-supplied ORDER BY.
 		Try
+			CheckOrderByClause(strOrderBy)
 			Dim sqSelect As String
 			Dim alColumnNames As New List(Of String)
 			sqSelect = "SELECT [fldKnockingBoxID], " &
@@ -349,6 +351,7 @@ Partial Friend NotInheritable Class clsDbKNOCKINGBOX
 	''' -----------------------------------------------------------------------------
 	Friend Shared Function GetDataTableSort(strOrderBy As String, scConnection As SqlClient.SqlConnection, stTransaction As SqlClient.SqlTransaction, lngfldKnockingBoxID As Long) As DataTable
 		Try
+			CheckOrderByClause(strOrderBy)
 			Dim sqSelect As String
 			' The ID filter comes before ORDER BY in the same string, so strOrderBy only reorders
 			' rows already limited to this ID.
@@ -439,6 +442,7 @@ Partial Friend NotInheritable Class clsDbKNOCKINGBOX
 	''' -----------------------------------------------------------------------------
 	Friend Shared Function GetDataSetSort(strOrderBy As String, scConnection As SqlClient.SqlConnection, stTransaction As SqlClient.SqlTransaction) As DataSet
 		Try
+			CheckOrderByClause(strOrderBy)
 			Dim sqSelect As String
 			' All rows, ordered by strOrderBy. The ORDER BY is part of the literal, so an empty
 			' strOrderBy fails here too.
@@ -545,6 +549,7 @@ Partial Friend NotInheritable Class clsDbKNOCKINGBOX
 	Friend Shared Function GetDataSetSort(strOrderBy As String, scConnection As SqlClient.SqlConnection, stTransaction As SqlClient.SqlTransaction, ParamArray aspParams As SqlClient.SqlParameter()) As DataSet
 		' Exact-match filter plus ORDER BY, returned in a DataSet.
 		Try
+			CheckOrderByClause(strOrderBy)
 			Dim sqSelect As String
 			Dim alColumnNames As New List(Of String)
 			sqSelect = "SELECT [fldKnockingBoxID], " &
@@ -674,6 +679,7 @@ Partial Friend NotInheritable Class clsDbKNOCKINGBOX
 	Friend Shared Function GetDataSetLikeSort(strOrderBy As String, scConnection As SqlClient.SqlConnection, stTransaction As SqlClient.SqlTransaction, ParamArray aspParams As SqlClient.SqlParameter()) As DataSet
 		' LIKE filter plus ORDER BY, returned in a DataSet.
 		Try
+			CheckOrderByClause(strOrderBy)
 			Dim sqSelect As String
 			Dim alColumnNames As New List(Of String)
 			sqSelect = "SELECT [fldKnockingBoxID], " &

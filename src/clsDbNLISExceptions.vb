@@ -6501,9 +6501,9 @@ Friend NotInheritable Class clsDbNLISExceptions
     ''' command runs.
     ''' </summary>
     Private Shared Function ValidateOrderBy(ByVal strOrderBy As String) As String
-        ' Only column names, brackets, dots, commas, spaces and sort directions may go into the ORDER BY clause
+        ' Only column names (with brackets and dots), each with an optional sort direction, separated by commas, may go into the ORDER BY clause
 
-        If strOrderBy IsNot Nothing AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\.,\s]*$") Then
+        If strOrderBy IsNot Nothing AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*([\w\[\]\.]+(\s+(ASC|DESC))?(\s*,\s*[\w\[\]\.]+(\s+(ASC|DESC))?)*)?\s*$", System.Text.RegularExpressions.RegexOptions.IgnoreCase) Then
             ' Thrown before any connection is opened, so a rejected ORDER BY never reaches the
             ' server. Every caller runs this inside its own Try, so the caller's Catch ex As
             ' Exception catches it and throws it again wrapped in a second ApplicationException

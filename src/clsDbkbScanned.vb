@@ -3578,13 +3578,14 @@ Friend NotInheritable Class clsDbkbScanned
     #Region "Tables.kbScanned.CheckOrderBy(String) As String - Validate sort expression"
     ''' <summary>
     ''' Checks the sort text, the only caller string placed into the SQL itself rather than bound as
-    ''' a parameter. The pattern allows only letters, digits, underscore, whitespace, square
-    ''' brackets, commas and dots. So "[ScannedDateTime] DESC, ScannedData" passes, while
-    ''' "LEN(ScannedData)" fails on the parentheses, and any text with a quote, semicolon or dash
-    ''' fails as well.
+    ''' a parameter. The pattern allows only a comma-separated list of names (letters, digits,
+    ''' underscore, square brackets and dots), each with an optional ASC or DESC. So
+    ''' "[ScannedDateTime] DESC, ScannedData" passes, while "LEN(ScannedData)" fails on the
+    ''' parentheses, "ScannedData DELETE FROM kbScanned" on the words after the name, and any text
+    ''' with a quote, semicolon or dash fails as well.
     ''' </summary>
     Private Shared Function CheckOrderBy(ByVal strOrderBy As String) As String
-        If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]*$") Then
+        If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*([\w\[\]\.]+(\s+(ASC|DESC))?(\s*,\s*[\w\[\]\.]+(\s+(ASC|DESC))?)*)?\s*$", RegexOptions.IgnoreCase) Then
             ' Every caller runs this check inside its own Try. A rejected expression therefore
             ' reaches the caller as that method's ApplicationException, with this one as
             ' InnerException, and no connection has been opened and no command sent by then.

@@ -27,8 +27,8 @@ Public Class clsGeneralMethods
         Dim intCheckDigit As Integer
         Dim strBarCodeDataCheck As String
 
-        ' A non-digit character throws, and the exception is swallowed, so intCheckDigit stays 0
-        ' and "0" is appended. An empty string also gets "0".
+        ' A non-digit character throws, and the exception is passed to the caller. An empty string
+        ' gets "0".
         Try
             ReDim intChars(strBarcodeData.Length - 1)
 
@@ -54,7 +54,7 @@ Public Class clsGeneralMethods
             End If
 
         Catch ex As Exception
-
+            Throw
         End Try
 
         strBarCodeDataCheck = strBarcodeData & intCheckDigit.ToString
@@ -285,7 +285,7 @@ Public Class clsGeneralMethods
                     ' columns as text.
                     strConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & strFile & ";Extended Properties=""Excel 8.0;HDR=Yes;IMEX=1"""
                 ElseIf (strExtension.Trim = ".xlsx") Then
-                    strConnectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & strFile & ";Extended Properties=""Excel 12.0;HDR=Yes;IMEX=2"""
+                    strConnectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & strFile & ";Extended Properties=""Excel 12.0;HDR=Yes;IMEX=1"""
                 End If
 
                 ' Only a worksheet named Sheet1 is read.
@@ -627,12 +627,13 @@ Public Class clsGeneralMethods
             ' Convert the byte array back to drawing image
             ms = New MemoryStream(bytePicture)
             ' Returns Nothing, after showing a message box, when the bytes are not a readable
-            ' image.
+            ' image. The image reads from the stream for as long as it lives, so the stream is
+            ' closed only when no image was made.
             picture = Drawing.Image.FromStream(ms)
         Catch ex As Exception
             MessageBox.Show("GetImageFromByteArray :" & ex.Message)
         Finally
-            If ms IsNot Nothing Then
+            If ms IsNot Nothing AndAlso picture Is Nothing Then
                 ms.Close()
                 ms.Dispose()
             End If
@@ -791,15 +792,16 @@ Public Class clsGeneralMethods
         Catch sx As SqlException
             Throw New Exception(sx.Message)
         Finally
-            mySQLAdapter.Dispose()
-            mySQLConnection.Close()
+            If mySQLAdapter IsNot Nothing Then mySQLAdapter.Dispose()
+            If mySQLConnection IsNot Nothing Then mySQLConnection.Close()
         End Try
 
     End Function
 
     ''' <summary>
     ''' Straight-line monthly decline. For example, cost 1200, salvage 200 and a 10-month term give
-    ''' 100 per month, so after 3 months the stored value is 1000 - 300 = 700.
+    ''' 100 per month, so after 3 months the stored value is 1000 - 300 = 700. Returns the number
+    ''' of rows updated.
     ''' </summary>
     Public Shared Function CalculateDepreciation() As Integer
         Dim intRowsAffected As Integer
@@ -820,7 +822,7 @@ Public Class clsGeneralMethods
             For asset As Integer = 0 To (ds.Tables(0).Rows.Count - 1)
 
                 ' A DBNull in these columns throws on conversion; the outer Catch then stops the
-                ' loop silently.
+                ' loop and passes the error to the caller.
                 dblPurchaseCost = ds.Tables(0).Rows(asset)!DepreciationPurchaseCost        ' basis
                 dblSalvageValue = ds.Tables(0).Rows(asset)!DepreciationSalvageValue        ' scrap value
                 intDepreciationTerm = ds.Tables(0).Rows(asset)!DepreciationPeriod          ' total number of months
@@ -845,15 +847,16 @@ Public Class clsGeneralMethods
                     parameters.Add("@LastDepreciationDate", Date.Now)
                     parameters.Add("@DepreciationID", ds.Tables(0).Rows(asset)!DepreciationID)
 
-                    intRowsAffected = nonquerySQL(strSQL, parameters)
+                    intRowsAffected += nonquerySQL(strSQL, parameters)
                 End If
 
             Next
 
         Catch ex As Exception
-
+            Throw
         End Try
 
+        Return intRowsAffected
     End Function
 
 End Class

@@ -212,6 +212,7 @@ Public Class frmDatabaseConnectionLost
         If (dlg.ShowDialog() = DialogResult.OK) Then
             strFileName = dlg.SelectedPath
         End If
+        dlg.Dispose()
 
         Return strFileName
     End Function

@@ -6,6 +6,7 @@ Module mdlStart
     Public g_strFirstTimeRun As String
     Public gStrSoftwareVersion As String
     Public g_stringDBSetUpPass As String
+    Public g_strSAPassword As String
     Public gStrDatabaseName As String
     Public gStrDBFileName As String
     Public gStrDBLogName As String
@@ -66,6 +67,7 @@ Module mdlStart
         g_strFirstTimeRun = clsAppConfigSettings.ReadSetting("FirstRun")
         gStrSoftwareVersion = clsAppConfigSettings.ReadSetting("SoftwareVersion")
         g_stringDBSetUpPass = clsAppConfigSettings.ReadSetting("DBSetUpPass")
+        g_strSAPassword = clsAppConfigSettings.ReadSetting("SAPassword")
         gStrDatabaseName = clsAppConfigSettings.ReadSetting("DatabaseName")
         gStrDBFileName = clsAppConfigSettings.ReadSetting("DBFileName")
         gStrDBLogName = clsAppConfigSettings.ReadSetting("DBLogName")

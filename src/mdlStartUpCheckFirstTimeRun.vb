@@ -149,7 +149,7 @@ Module mdlStartUpCheckFirstTimeRun
         CreateDatabaseForSingle = True
         Dim strContents As String = ""
         ' Connects to master because the target database does not exist yet.
-        Dim strConnection As String = "Data Source=" & Environment.MachineName & "\CYROFEN;Initial Catalog=master;Persist Security Info=True;User ID=sa;Password=YOUR_SA_PASSWORD"
+        Dim strConnection As String = "Data Source=" & Environment.MachineName & "\CYROFEN;Initial Catalog=master;Persist Security Info=True;User ID=sa;Password=" & g_strSAPassword
         Try
             strContents = GetFileContents(gStrCreateDBFilePath)
             If strContents.Length > 0 Then
@@ -203,7 +203,7 @@ Module mdlStartUpCheckFirstTimeRun
         Dim strContents As String = ""
         ' gStrDatabaseName must name the database the create script made, or the table script runs
         ' against a missing catalog.
-        Dim strConnection As String = "Data Source=" & Environment.MachineName & "\CYROFEN;Initial Catalog=" & gStrDatabaseName & ";Persist Security Info=True;User ID=sa;Password=YOUR_SA_PASSWORD"
+        Dim strConnection As String = "Data Source=" & Environment.MachineName & "\CYROFEN;Initial Catalog=" & gStrDatabaseName & ";Persist Security Info=True;User ID=sa;Password=" & g_strSAPassword
         Try
             strContents = GetFileContents(gStrCreateTableFilePath)
             If strContents.Length > 0 Then

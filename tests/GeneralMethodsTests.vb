@@ -9,7 +9,7 @@ Public Class GeneralMethodsTests
     <Fact>
     Public Sub CheckDigitAndJulianDay()
         Assert.Equal("12342", clsGeneralMethods.AppendCheckDigit("1234"))
-        Assert.Equal("12a0", clsGeneralMethods.AppendCheckDigit("12a"))
+        Assert.Throws(Of InvalidCastException)(Sub() clsGeneralMethods.AppendCheckDigit("12a"))
         Assert.Equal(32L, clsGeneralMethods.ConvertDateToJulian(New Date(2023, 2, 1)))
         Assert.Equal(366L, clsGeneralMethods.ConvertDateToJulian(New Date(2024, 12, 31)))
     End Sub

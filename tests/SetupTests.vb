@@ -5,6 +5,7 @@
 Public Class DatabaseFixture
     Public Const PresetDBFilePath As String = "C:\KnockingBox\AddDBFileNameHere.mdf"
     Public Const PresetDBLogPath As String = "C:\KnockingBox\AddDBLogFileNameHere.ldf"
+    Public Const SAPassword As String = "TestSAPassword"
 
     Public ReadOnly TablesCreated As Boolean
     Public ReadOnly ErrorMessage As String
@@ -20,6 +21,7 @@ Public Class DatabaseFixture
         gStrDBFilePath = "C:\KnockingBox\KnockingBox.mdf"
         gStrDBLogPath = "C:\KnockingBox\KnockingBox_log.ldf"
         gStrDatabaseName = "KnockingBox"
+        g_strSAPassword = SAPassword
 
         TablesCreated = CreateDatabaseForSingle(strError) AndAlso CreateTablesForSingle(strError, strConnection)
         ErrorMessage = strError
@@ -70,6 +72,12 @@ Public Class SetupTests
             End Using
         End Using
     End Function
+
+    <Fact>
+    Public Sub SingleEdition_LogsInWithTheSAPasswordSetting()
+        m_fx.UseDatabase()
+        Assert.EndsWith(";Password=" & DatabaseFixture.SAPassword, m_fx.ConnectionString)
+    End Sub
 
     <Fact>
     Public Sub Enterprise_CreatesTheNamedDatabase_AndLeavesTheConnectionUnsetWhenTheTablesFail()
@@ -151,12 +159,22 @@ Public Class SetupTests
         AddAsset(strRunning, Date.Today.AddMonths(-3), 10)
         AddAsset(strEnded, Date.Today.AddMonths(-5), 2)
 
-        clsGeneralMethods.CalculateDepreciation()
+        Assert.Equal(1, clsGeneralMethods.CalculateDepreciation())
 
         ' (1200 - 200) - 3 * (1000 / 10)
         Dim drRunning As DataRow = Asset(strRunning)
         Assert.Equal(700D, CDec(drRunning("DepreciationCurrentValue")))
         Assert.Equal(Date.Today, CDate(drRunning("DepreciationLastDepreciationDate")).Date)
         Assert.True(Asset(strEnded).IsNull("DepreciationCurrentValue"))
+
+        ' An asset without a term stops the run, and the caller is told.
+        Using scConnection As New SqlConnection(g_strConnectionString)
+            scConnection.Open()
+            Using scCommand As New SqlCommand("UPDATE eaDepreciation SET DepreciationPeriod = NULL WHERE DepreciationPurchaseOrder = @Order", scConnection)
+                scCommand.Parameters.AddWithValue("@Order", strEnded)
+                scCommand.ExecuteNonQuery()
+            End Using
+        End Using
+        Assert.ThrowsAny(Of Exception)(Sub() clsGeneralMethods.CalculateDepreciation())
     End Sub
 End Class

@@ -160,8 +160,18 @@ Public Class TableTests
         Using scConnection As New SqlConnection(g_strConnectionString)
             scConnection.Open()
             Assert.Throws(Of ApplicationException)(Sub() clsDbKNOCKINGBOX.GetDataTableSort("fldKnockingBoxID --", scConnection))
+            AssertRefusedBeforeTheServer(Sub() clsDbKNOCKINGBOX.GetDataTableSort("fldKnockingBoxID DELETE FROM KNOCKINGBOX", scConnection))
         End Using
+        ' Words after a column name (another statement) are refused before the command is sent.
+        AssertRefusedBeforeTheServer(Sub() clsDbkbScanned.GetDataTableSort("ScannedData DELETE FROM kbScanned"))
+        AssertRefusedBeforeTheServer(Sub() clsDbNLISExceptions.GetDataTableSort("fldNLISExceptionID DELETE FROM NLISExceptions"))
+        AssertRefusedBeforeTheServer(Sub() clsDbKNOCKINGBOX.GetDataTableSort("fldKnockingBoxID DELETE FROM KNOCKINGBOX"))
+        clsDbKNOCKINGBOX.GetDataTableSort("[fldKnockingBoxDateTime] DESC, fldKnockingBoxID")
         Assert.Equal("1", clsDbCONFIG.GetValue(strPrefix & "A"))
+    End Sub
+
+    Private Shared Sub AssertRefusedBeforeTheServer(ByVal action As Action)
+        Assert.IsType(Of ApplicationException)(Assert.Throws(Of ApplicationException)(action).InnerException)
     End Sub
 
     <Fact>
