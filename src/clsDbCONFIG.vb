@@ -2917,7 +2917,7 @@ Friend NotInheritable Class clsDbCONFIG
             scConnection.Open()
             ' AddWithValue sends the String key as NVarChar, and a Nothing key is treated as not
             ' supplied.
-            scCommand.Parameters.AddWithValue("@fldConfigKey", strKey).Value = strKey
+            scCommand.Parameters.AddWithValue("@fldConfigKey", strKey)
             Dim drResults As SqlClient.SqlDataReader = scCommand.ExecuteReader()
             ' Each row read overwrites strVal, so if the key occurs more than once, the last row
             ' returned wins.
@@ -3128,8 +3128,7 @@ Friend NotInheritable Class clsDbCONFIG
             ByVal fldConfigValue As String) As clsDrCONFIG
             Dim drRow As clsDrCONFIG = CType(Me.NewRow(), clsDrCONFIG)
             ' The array order must match the column order set by InitClass: key first, then value.
-            Dim svItems() As Object = New Object() {fldConfigKey, fldConfigValue}
-            drRow.ItemArray = svItems
+            drRow.ItemArray = New Object() {fldConfigKey, fldConfigValue}
             Me.Rows.Add(drRow)
             Return drRow
         End Function

@@ -1,9 +1,4 @@
-Imports Infragistics
-Imports Infragistics.Win.UltraWinEditors
-Imports Infragistics.Win
-Imports Infragistics.Win.UltraWinGrid
 Imports System.Data.SqlClient
-Imports System.Runtime.CompilerServices
 Imports System.Threading
 
 Partial Friend NotInheritable Class clsDbKNOCKINGBOX
@@ -211,7 +206,7 @@ Partial Friend NotInheritable Class clsDbKNOCKINGBOX
             scConn.Open()
             Dim MyReader As SqlClient.SqlDataReader
             With scmdCmd
-                .Parameters.AddWithValue("@fldKnockingBoxRFID", strRFiDData).Value = strRFiDData
+                .Parameters.AddWithValue("@fldKnockingBoxRFID", strRFiDData)
             End With
             MyReader = scmdCmd.ExecuteReader()
             While MyReader.Read

@@ -15,7 +15,7 @@ Partial Friend NotInheritable Class clsDbKNOCKINGBOX
 		' carries the value to compare.
 		Try
 			Dim sqSelect As String
-			Dim alColumnNames As New List(Of String)
+			Dim lstrWhere As New List(Of String)
 			' This fourteen-column list is repeated in every method of the class. A schema change
 			' must be made in each copy, or different callers get tables of different shapes.
 			sqSelect = "SELECT [fldKnockingBoxID], " &
@@ -44,16 +44,16 @@ Partial Friend NotInheritable Class clsDbKNOCKINGBOX
 				' "@fldKnockingBoxSex" filters on [fldKnockingBoxSex]. The name must match a
 				' KNOCKINGBOX column exactly, or the query fails when it runs. Trim strips '@'
 				' from both ends of the name, not only the front.
-				alColumnNames.Add("[" & spParam.ParameterName.Trim(New Char() {"@"c}) & "] = " & spParam.ParameterName)
+				lstrWhere.Add("[" & spParam.ParameterName.Trim(New Char() {"@"c}) & "] = " & spParam.ParameterName)
 			Next
 
-			If alColumnNames.Count > 0 Then
+			If lstrWhere.Count > 0 Then
 				' Filters are joined with AND in the order given. For example,
 				' "@fldKnockingBoxEarTag" and "@fldKnockingBoxProcessed" give "WHERE
 				' [fldKnockingBoxEarTag] = @fldKnockingBoxEarTag AND [fldKnockingBoxProcessed] =
 				' @fldKnockingBoxProcessed". With no parameters the WHERE clause is left out and
 				' every row is returned.
-				sqSelect &= " WHERE " & Join(alColumnNames.ToArray(), " AND ")
+				sqSelect &= " WHERE " & Join(lstrWhere.ToArray(), " AND ")
 			End If
 
 			' stTransaction must be Nothing when scConnection has no open transaction, and
@@ -100,7 +100,7 @@ Partial Friend NotInheritable Class clsDbKNOCKINGBOX
 		Try
 			CheckOrderByClause(strOrderBy)
 			Dim sqSelect As String
-			Dim alColumnNames As New List(Of String)
+			Dim lstrWhere As New List(Of String)
 			sqSelect = "SELECT [fldKnockingBoxID], " &
 						"[fldKnockingBoxRFID], " &
 						"[fldKnockingBoxSex], " &
@@ -122,13 +122,13 @@ Partial Friend NotInheritable Class clsDbKNOCKINGBOX
 							"Parameter: " & spParam.ParameterName)
 				' Each parameter adds one "=" condition. Passing the same name twice makes
 				' SqlClient reject the duplicate parameter.
-				alColumnNames.Add("[" & spParam.ParameterName.Trim(New Char() {"@"c}) & "] = " & spParam.ParameterName)
+				lstrWhere.Add("[" & spParam.ParameterName.Trim(New Char() {"@"c}) & "] = " & spParam.ParameterName)
 			Next
 
-			If alColumnNames.Count > 0 Then
+			If lstrWhere.Count > 0 Then
 				' Conditions are combined with AND only. There is no way here to ask for rows
 				' matching any one of several values.
-				sqSelect &= " WHERE " & Join(alColumnNames.ToArray(), " AND ")
+				sqSelect &= " WHERE " & Join(lstrWhere.ToArray(), " AND ")
 			End If
 
 			' strOrderBy is inserted as SQL text, not as a parameter, so it must be a valid column
@@ -170,7 +170,7 @@ Partial Friend NotInheritable Class clsDbKNOCKINGBOX
 		' kinds in one call is allowed.
 		Try
 			Dim sqSelect As String
-			Dim alColumnNames As New List(Of String)
+			Dim lstrWhere As New List(Of String)
 			sqSelect = "SELECT [fldKnockingBoxID], " &
 						"[fldKnockingBoxRFID], " &
 						"[fldKnockingBoxSex], " &
@@ -195,16 +195,16 @@ Partial Friend NotInheritable Class clsDbKNOCKINGBOX
 				' value. Other types, DBNull included, use "=". A column = NULL test matches no
 				' rows under the default ANSI_NULLS setting.
 				If TypeOf spParam.Value Is String Then
-					alColumnNames.Add("[" & spParam.ParameterName.Trim(New Char() {"@"c}) & "] LIKE " & spParam.ParameterName)
+					lstrWhere.Add("[" & spParam.ParameterName.Trim(New Char() {"@"c}) & "] LIKE " & spParam.ParameterName)
 				Else
-					alColumnNames.Add("[" & spParam.ParameterName.Trim(New Char() {"@"c}) & "] = " & spParam.ParameterName)
+					lstrWhere.Add("[" & spParam.ParameterName.Trim(New Char() {"@"c}) & "] = " & spParam.ParameterName)
 				End If
 			Next
 
-			If alColumnNames.Count > 0 Then
+			If lstrWhere.Count > 0 Then
 				' With no parameters there is no WHERE, so the LIKE variant also returns every
 				' row.
-				sqSelect &= " WHERE " & Join(alColumnNames.ToArray(), " AND ")
+				sqSelect &= " WHERE " & Join(lstrWhere.ToArray(), " AND ")
 			End If
 
 			Using cmSelect As New SqlClient.SqlCommand(sqSelect, scConnection, stTransaction)
@@ -243,7 +243,7 @@ Partial Friend NotInheritable Class clsDbKNOCKINGBOX
 		Try
 			CheckOrderByClause(strOrderBy)
 			Dim sqSelect As String
-			Dim alColumnNames As New List(Of String)
+			Dim lstrWhere As New List(Of String)
 			sqSelect = "SELECT [fldKnockingBoxID], " &
 						"[fldKnockingBoxRFID], " &
 						"[fldKnockingBoxSex], " &
@@ -264,14 +264,14 @@ Partial Friend NotInheritable Class clsDbKNOCKINGBOX
 				If Not spParam.ParameterName.StartsWith("@") Then Throw New ApplicationException("Parameter name missing leading '@'. " & _
 							"Parameter: " & spParam.ParameterName)
 				If TypeOf spParam.Value Is String Then
-					alColumnNames.Add("[" & spParam.ParameterName.Trim(New Char() {"@"c}) & "] LIKE " & spParam.ParameterName)
+					lstrWhere.Add("[" & spParam.ParameterName.Trim(New Char() {"@"c}) & "] LIKE " & spParam.ParameterName)
 				Else
-					alColumnNames.Add("[" & spParam.ParameterName.Trim(New Char() {"@"c}) & "] = " & spParam.ParameterName)
+					lstrWhere.Add("[" & spParam.ParameterName.Trim(New Char() {"@"c}) & "] = " & spParam.ParameterName)
 				End If
 			Next
 
-			If alColumnNames.Count > 0 Then
-				sqSelect &= " WHERE " & Join(alColumnNames.ToArray(), " AND ")
+			If lstrWhere.Count > 0 Then
+				sqSelect &= " WHERE " & Join(lstrWhere.ToArray(), " AND ")
 			End If
 
 			' ORDER BY is added after the LIKE and "=" conditions, and applies whether or not any
@@ -492,7 +492,7 @@ Partial Friend NotInheritable Class clsDbKNOCKINGBOX
 		' filters are passed.
 		Try
 			Dim sqSelect As String
-			Dim alColumnNames As New List(Of String)
+			Dim lstrWhere As New List(Of String)
 			sqSelect = "SELECT [fldKnockingBoxID], " &
 						"[fldKnockingBoxRFID], " &
 						"[fldKnockingBoxSex], " &
@@ -512,11 +512,11 @@ Partial Friend NotInheritable Class clsDbKNOCKINGBOX
 			For Each spParam In aspParams
 				If Not spParam.ParameterName.StartsWith("@") Then Throw New ApplicationException("Parameter name missing leading '@'. " & _
 							"Parameter: " & spParam.ParameterName)
-				alColumnNames.Add("[" & spParam.ParameterName.Trim(New Char() {"@"c}) & "] = " & spParam.ParameterName)
+				lstrWhere.Add("[" & spParam.ParameterName.Trim(New Char() {"@"c}) & "] = " & spParam.ParameterName)
 			Next
 
-			If alColumnNames.Count > 0 Then
-				sqSelect &= " WHERE " & Join(alColumnNames.ToArray(), " AND ")
+			If lstrWhere.Count > 0 Then
+				sqSelect &= " WHERE " & Join(lstrWhere.ToArray(), " AND ")
 			End If
 
 			Using cmSelect As New SqlClient.SqlCommand(sqSelect, scConnection, stTransaction)
@@ -551,7 +551,7 @@ Partial Friend NotInheritable Class clsDbKNOCKINGBOX
 		Try
 			CheckOrderByClause(strOrderBy)
 			Dim sqSelect As String
-			Dim alColumnNames As New List(Of String)
+			Dim lstrWhere As New List(Of String)
 			sqSelect = "SELECT [fldKnockingBoxID], " &
 						"[fldKnockingBoxRFID], " &
 						"[fldKnockingBoxSex], " &
@@ -571,11 +571,11 @@ Partial Friend NotInheritable Class clsDbKNOCKINGBOX
 			For Each spParam In aspParams
 				If Not spParam.ParameterName.StartsWith("@") Then Throw New ApplicationException("Parameter name missing leading '@'. " & _
 							"Parameter: " & spParam.ParameterName)
-				alColumnNames.Add("[" & spParam.ParameterName.Trim(New Char() {"@"c}) & "] = " & spParam.ParameterName)
+				lstrWhere.Add("[" & spParam.ParameterName.Trim(New Char() {"@"c}) & "] = " & spParam.ParameterName)
 			Next
 
-			If alColumnNames.Count > 0 Then
-				sqSelect &= " WHERE " & Join(alColumnNames.ToArray(), " AND ")
+			If lstrWhere.Count > 0 Then
+				sqSelect &= " WHERE " & Join(lstrWhere.ToArray(), " AND ")
 			End If
 
 			' Appended after the optional WHERE, so sorting still applies when aspParams is empty.
@@ -614,7 +614,7 @@ Partial Friend NotInheritable Class clsDbKNOCKINGBOX
 		' partially.
 		Try
 			Dim sqSelect As String
-			Dim alColumnNames As New List(Of String)
+			Dim lstrWhere As New List(Of String)
 			sqSelect = "SELECT [fldKnockingBoxID], " &
 						"[fldKnockingBoxRFID], " &
 						"[fldKnockingBoxSex], " &
@@ -637,14 +637,14 @@ Partial Friend NotInheritable Class clsDbKNOCKINGBOX
 				If TypeOf spParam.Value Is String Then
 					' A String with no wildcard still matches only that value, though LIKE ignores
 					' trailing spaces the way "=" does.
-					alColumnNames.Add("[" & spParam.ParameterName.Trim(New Char() {"@"c}) & "] LIKE " & spParam.ParameterName)
+					lstrWhere.Add("[" & spParam.ParameterName.Trim(New Char() {"@"c}) & "] LIKE " & spParam.ParameterName)
 				Else
-					alColumnNames.Add("[" & spParam.ParameterName.Trim(New Char() {"@"c}) & "] = " & spParam.ParameterName)
+					lstrWhere.Add("[" & spParam.ParameterName.Trim(New Char() {"@"c}) & "] = " & spParam.ParameterName)
 				End If
 			Next
 
-			If alColumnNames.Count > 0 Then
-				sqSelect &= " WHERE " & Join(alColumnNames.ToArray(), " AND ")
+			If lstrWhere.Count > 0 Then
+				sqSelect &= " WHERE " & Join(lstrWhere.ToArray(), " AND ")
 			End If
 
 			Using cmSelect As New SqlClient.SqlCommand(sqSelect, scConnection, stTransaction)
@@ -681,7 +681,7 @@ Partial Friend NotInheritable Class clsDbKNOCKINGBOX
 		Try
 			CheckOrderByClause(strOrderBy)
 			Dim sqSelect As String
-			Dim alColumnNames As New List(Of String)
+			Dim lstrWhere As New List(Of String)
 			sqSelect = "SELECT [fldKnockingBoxID], " &
 						"[fldKnockingBoxRFID], " &
 						"[fldKnockingBoxSex], " &
@@ -702,14 +702,14 @@ Partial Friend NotInheritable Class clsDbKNOCKINGBOX
 				If Not spParam.ParameterName.StartsWith("@") Then Throw New ApplicationException("Parameter name missing leading '@'. " & _
 							"Parameter: " & spParam.ParameterName)
 				If TypeOf spParam.Value Is String Then
-					alColumnNames.Add("[" & spParam.ParameterName.Trim(New Char() {"@"c}) & "] LIKE " & spParam.ParameterName)
+					lstrWhere.Add("[" & spParam.ParameterName.Trim(New Char() {"@"c}) & "] LIKE " & spParam.ParameterName)
 				Else
-					alColumnNames.Add("[" & spParam.ParameterName.Trim(New Char() {"@"c}) & "] = " & spParam.ParameterName)
+					lstrWhere.Add("[" & spParam.ParameterName.Trim(New Char() {"@"c}) & "] = " & spParam.ParameterName)
 				End If
 			Next
 
-			If alColumnNames.Count > 0 Then
-				sqSelect &= " WHERE " & Join(alColumnNames.ToArray(), " AND ")
+			If lstrWhere.Count > 0 Then
+				sqSelect &= " WHERE " & Join(lstrWhere.ToArray(), " AND ")
 			End If
 
 			' strOrderBy goes in after all the conditions, so it sorts only the rows the filters

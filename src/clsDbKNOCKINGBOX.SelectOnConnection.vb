@@ -28,12 +28,12 @@ Partial Friend NotInheritable Class clsDbKNOCKINGBOX
 
 			Using cmdSelect As New SqlClient.SqlCommand(strSQL, scConnection)
 
-				Using adCustomers As New SqlClient.SqlDataAdapter(cmdSelect)
+				Using adSelect As New SqlClient.SqlDataAdapter(cmdSelect)
 					Using dtblReturn As New DataTable("KNOCKINGBOX")
 
 						' Fill opens the connection if it is closed and closes it again
 						' afterwards; a connection that is already open is left open.
-						adCustomers.Fill(dtblReturn)
+						adSelect.Fill(dtblReturn)
 
 						' An empty result leaves drReturn as Nothing, so callers must check for
 						' Nothing before reading fields.
@@ -119,10 +119,10 @@ Partial Friend NotInheritable Class clsDbKNOCKINGBOX
 				' objects on each call.
 				cmdSelect.Parameters.AddRange(aspParams)
 
-				Using adCustomers As New SqlClient.SqlDataAdapter(cmdSelect)
+				Using adSelect As New SqlClient.SqlDataAdapter(cmdSelect)
 					Using dtblReturn As New DataTable("KNOCKINGBOX")
 
-						adCustomers.Fill(dtblReturn)
+						adSelect.Fill(dtblReturn)
 
 						If dtblReturn.Rows.Count > 0 Then
 							drReturn = dtblReturn.Rows(0)
@@ -196,10 +196,10 @@ Partial Friend NotInheritable Class clsDbKNOCKINGBOX
 
 				cmdSelect.Parameters.AddRange(aspParams)
 
-				Using adCustomers As New SqlClient.SqlDataAdapter(cmdSelect)
+				Using adSelect As New SqlClient.SqlDataAdapter(cmdSelect)
 					Using dtblReturn As New DataTable("KNOCKINGBOX")
 
-						adCustomers.Fill(dtblReturn)
+						adSelect.Fill(dtblReturn)
 
 						If dtblReturn.Rows.Count > 0 Then
 							drReturn = dtblReturn.Rows(0)
@@ -251,10 +251,10 @@ Partial Friend NotInheritable Class clsDbKNOCKINGBOX
 				' A Long value is sent as a bigint parameter.
 				cmdSelect.Parameters.AddWithValue("@fldKnockingBoxID", lngfldKnockingBoxID)
 
-				Using adCustomers As New SqlClient.SqlDataAdapter(cmdSelect)
+				Using adSelect As New SqlClient.SqlDataAdapter(cmdSelect)
 					Using dtblReturn As New DataTable("KNOCKINGBOX")
 
-						adCustomers.Fill(dtblReturn)
+						adSelect.Fill(dtblReturn)
 
 						If dtblReturn.Rows.Count > 0 Then
 							drReturn = dtblReturn.Rows(0)
@@ -301,13 +301,13 @@ Partial Friend NotInheritable Class clsDbKNOCKINGBOX
 
 			Using cmdSelect As New SqlClient.SqlCommand(strSQL, scConnection)
 
-				Using adCustomers As New SqlClient.SqlDataAdapter(cmdSelect)
+				Using adSelect As New SqlClient.SqlDataAdapter(cmdSelect)
 
 					' The function name is used as the return variable. If Fill fails, the error
 					' is rethrown, so no half-filled table is returned.
 					GetDataTable = New DataTable("KNOCKINGBOX")
 
-					adCustomers.Fill(GetDataTable)
+					adSelect.Fill(GetDataTable)
 
 				End Using
 
@@ -351,11 +351,11 @@ Partial Friend NotInheritable Class clsDbKNOCKINGBOX
 
 			Using cmdSelect As New SqlClient.SqlCommand(strSQL, scConnection)
 
-				Using adCustomers As New SqlClient.SqlDataAdapter(cmdSelect)
+				Using adSelect As New SqlClient.SqlDataAdapter(cmdSelect)
 
 					GetDataTableSort = New DataTable("KNOCKINGBOX")
 
-					adCustomers.Fill(GetDataTableSort)
+					adSelect.Fill(GetDataTableSort)
 
 				End Using
 
@@ -411,11 +411,11 @@ Partial Friend NotInheritable Class clsDbKNOCKINGBOX
 
 				cmdSelect.Parameters.AddRange(aspParams)
 
-				Using adCustomers As New SqlClient.SqlDataAdapter(cmdSelect)
+				Using adSelect As New SqlClient.SqlDataAdapter(cmdSelect)
 
 					GetDataTable = New DataTable("KNOCKINGBOX")
 
-					adCustomers.Fill(GetDataTable)
+					adSelect.Fill(GetDataTable)
 
 				End Using
 
@@ -478,11 +478,11 @@ Partial Friend NotInheritable Class clsDbKNOCKINGBOX
 
 				cmdSelect.Parameters.AddRange(aspParams)
 
-				Using adCustomers As New SqlClient.SqlDataAdapter(cmdSelect)
+				Using adSelect As New SqlClient.SqlDataAdapter(cmdSelect)
 
 					GetDataTableSort = New DataTable("KNOCKINGBOX")
 
-					adCustomers.Fill(GetDataTableSort)
+					adSelect.Fill(GetDataTableSort)
 
 				End Using
 
@@ -542,11 +542,11 @@ Partial Friend NotInheritable Class clsDbKNOCKINGBOX
 
 				cmdSelect.Parameters.AddRange(aspParams)
 
-				Using adCustomers As New SqlClient.SqlDataAdapter(cmdSelect)
+				Using adSelect As New SqlClient.SqlDataAdapter(cmdSelect)
 
 					GetDataTableLike = New DataTable("KNOCKINGBOX")
 
-					adCustomers.Fill(GetDataTableLike)
+					adSelect.Fill(GetDataTableLike)
 
 				End Using
 
@@ -611,11 +611,11 @@ Partial Friend NotInheritable Class clsDbKNOCKINGBOX
 
 				cmdSelect.Parameters.AddRange(aspParams)
 
-				Using adCustomers As New SqlClient.SqlDataAdapter(cmdSelect)
+				Using adSelect As New SqlClient.SqlDataAdapter(cmdSelect)
 
 					GetDataTableLikeSort = New DataTable("KNOCKINGBOX")
 
-					adCustomers.Fill(GetDataTableLikeSort)
+					adSelect.Fill(GetDataTableLikeSort)
 
 				End Using
 
@@ -657,11 +657,11 @@ Partial Friend NotInheritable Class clsDbKNOCKINGBOX
 
 				cmdSelect.Parameters.AddWithValue("@fldKnockingBoxID", lngfldKnockingBoxID)
 
-				Using adCustomers As New SqlClient.SqlDataAdapter(cmdSelect)
+				Using adSelect As New SqlClient.SqlDataAdapter(cmdSelect)
 
 					GetDataTable = New DataTable("KNOCKINGBOX")
 
-					adCustomers.Fill(GetDataTable)
+					adSelect.Fill(GetDataTable)
 
 				End Using
 
@@ -701,11 +701,11 @@ Partial Friend NotInheritable Class clsDbKNOCKINGBOX
 
 				cmdSelect.Parameters.AddWithValue("@fldKnockingBoxID", lngfldKnockingBoxID)
 
-				Using adCustomers As New SqlClient.SqlDataAdapter(cmdSelect)
+				Using adSelect As New SqlClient.SqlDataAdapter(cmdSelect)
 
 					GetDataTableSort = New DataTable("KNOCKINGBOX")
 
-					adCustomers.Fill(GetDataTableSort)
+					adSelect.Fill(GetDataTableSort)
 
 				End Using
 
@@ -745,13 +745,13 @@ Partial Friend NotInheritable Class clsDbKNOCKINGBOX
 
 			Using cmdSelect As New SqlClient.SqlCommand(strSQL, scConnection)
 
-				Using adCustomers As New SqlClient.SqlDataAdapter(cmdSelect)
+				Using adSelect As New SqlClient.SqlDataAdapter(cmdSelect)
 
 					GetDataSet = New DataSet
 
 					' Callers look up the filled table by this name, as in
 					' ds.Tables("KNOCKINGBOX").
-					adCustomers.Fill(GetDataSet, "KNOCKINGBOX")
+					adSelect.Fill(GetDataSet, "KNOCKINGBOX")
 
 				End Using
 
@@ -789,11 +789,11 @@ Partial Friend NotInheritable Class clsDbKNOCKINGBOX
 
 			Using cmdSelect As New SqlClient.SqlCommand(strSQL, scConnection)
 
-				Using adCustomers As New SqlClient.SqlDataAdapter(cmdSelect)
+				Using adSelect As New SqlClient.SqlDataAdapter(cmdSelect)
 
 					GetDataSetSort = New DataSet
 
-					adCustomers.Fill(GetDataSetSort, "KNOCKINGBOX")
+					adSelect.Fill(GetDataSetSort, "KNOCKINGBOX")
 
 				End Using
 
@@ -850,11 +850,11 @@ Partial Friend NotInheritable Class clsDbKNOCKINGBOX
 
 				cmdSelect.Parameters.AddRange(aspParams)
 
-				Using adCustomers As New SqlClient.SqlDataAdapter(cmdSelect)
+				Using adSelect As New SqlClient.SqlDataAdapter(cmdSelect)
 
 					GetDataSet = New DataSet
 
-					adCustomers.Fill(GetDataSet, "KNOCKINGBOX")
+					adSelect.Fill(GetDataSet, "KNOCKINGBOX")
 
 				End Using
 

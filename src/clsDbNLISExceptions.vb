@@ -6384,7 +6384,7 @@ Friend NotInheritable Class clsDbNLISExceptions
 
                     ' Add Parameters
                     '
-                    scCommand.Parameters.AddWithValue("@fldNLISExceptionID", CType(lngfldNLISExceptionID, Long))
+                    scCommand.Parameters.AddWithValue("@fldNLISExceptionID", lngfldNLISExceptionID)
 
                     ' Execute the Delete command
                     '
@@ -6431,7 +6431,7 @@ Friend NotInheritable Class clsDbNLISExceptions
 
                 ' Add Parameters
                 '
-                scCommand.Parameters.AddWithValue("@fldNLISExceptionID", CType(lngfldNLISExceptionID, Long))
+                scCommand.Parameters.AddWithValue("@fldNLISExceptionID", lngfldNLISExceptionID)
 
                 ' Execute the Delete command
                 '
@@ -6472,7 +6472,7 @@ Friend NotInheritable Class clsDbNLISExceptions
 
                 ' Add Parameters
                 '
-                scCommand.Parameters.AddWithValue("@fldNLISExceptionID", CType(lngfldNLISExceptionID, Long))
+                scCommand.Parameters.AddWithValue("@fldNLISExceptionID", lngfldNLISExceptionID)
 
                 ' Execute the Delete command
                 '

@@ -422,7 +422,7 @@ Public Class frmKnockingBoxAuto_Adam
                     Dim Comm As New SqlCommand(strSelect, Conn)
                     Conn.Open()
                     With Comm
-                        .Parameters.AddWithValue("@fldNLISExceptionRFID", strReceivedData).Value = strReceivedData
+                        .Parameters.AddWithValue("@fldNLISExceptionRFID", strReceivedData)
                     End With
                     Dim Reader As SqlDataReader = Comm.ExecuteReader
                     While Reader.Read
@@ -439,8 +439,8 @@ Public Class frmKnockingBoxAuto_Adam
                     Dim Comm As New SqlCommand(strSelect, Conn)
                     Conn.Open()
                     With Comm
-                        .Parameters.AddWithValue("@fldNLISTestingstatusCode", strStatusCode).Value = strStatusCode
-                        .Parameters.AddWithValue("@fldNLISTestingProgram", strProgramCode).Value = strProgramCode
+                        .Parameters.AddWithValue("@fldNLISTestingstatusCode", strStatusCode)
+                        .Parameters.AddWithValue("@fldNLISTestingProgram", strProgramCode)
                     End With
                     Dim Reader As SqlDataReader = Comm.ExecuteReader
                     While Reader.Read
