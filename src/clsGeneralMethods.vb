@@ -21,26 +21,25 @@ Public Class clsGeneralMethods
     ''' </summary>
     Public Shared Function AppendCheckDigit(ByVal strBarcodeData As String) As String
 
-        Dim intChars() As String
+        Dim strChars() As String
         Dim intCount As Integer
         Dim intTotal As Integer = 0
         Dim intCheckDigit As Integer
-        Dim strBarCodeDataCheck As String
 
         ' A non-digit character throws, and the exception is passed to the caller. An empty string
         ' gets "0".
         Try
-            ReDim intChars(strBarcodeData.Length - 1)
+            ReDim strChars(strBarcodeData.Length - 1)
 
             For intCount = 0 To (strBarcodeData.Length - 1)
-                intChars(intCount) = Mid(strBarcodeData, intCount + 1, 1)
+                strChars(intCount) = Mid(strBarcodeData, intCount + 1, 1)
             Next
 
-            For intCount = 0 To (intChars.Length - 1)
+            For intCount = 0 To (strChars.Length - 1)
                 If (intCount Mod 2 = 0) Then
-                    intTotal = intTotal + (intChars(intCount) * 3)
+                    intTotal = intTotal + (strChars(intCount) * 3)
                 Else
-                    intTotal = intTotal + intChars(intCount)
+                    intTotal = intTotal + strChars(intCount)
                 End If
             Next
 
@@ -57,8 +56,7 @@ Public Class clsGeneralMethods
             Throw
         End Try
 
-        strBarCodeDataCheck = strBarcodeData & intCheckDigit.ToString
-        Return strBarCodeDataCheck
+        Return strBarcodeData & intCheckDigit.ToString
 
     End Function
 
@@ -67,17 +65,13 @@ Public Class clsGeneralMethods
     ''' of a leap year gives 366. The "000" padding is lost because the result is stored in a Long.
     ''' </summary>
     Public Shared Function ConvertDateToJulian(ByVal dtDate As DateTime) As Long
-        Dim lngJulian As Long
         Dim strStartDate As String
-
-        Dim dtCurrentDate As Date = dtDate
 
         ' Day and month are both "01", so CDate gives 1 January whether the culture reads dd/MM or
         ' MM/dd.
         strStartDate = "01/01/" & Format(Year(dtDate), "0000")
 
-        lngJulian = Format(DateDiff("d", CDate(strStartDate), dtCurrentDate) + 1, "000")
-        ConvertDateToJulian = lngJulian
+        ConvertDateToJulian = Format(DateDiff("d", CDate(strStartDate), dtDate) + 1, "000")
 
     End Function
 
@@ -216,7 +210,7 @@ Public Class clsGeneralMethods
                 Directory.CreateDirectory(System.Environment.GetFolderPath(Environment.SpecialFolder.Personal) + "\Inventory Logs")
             End If
 
-            log = System.Environment.GetFolderPath(Environment.SpecialFolder.Personal) + "\Inventory Logs\Log_" & Format(Today(), "dd-MM-yy").ToString & ".txt"
+            log = System.Environment.GetFolderPath(Environment.SpecialFolder.Personal) + "\Inventory Logs\Log_" & Format(Today(), "dd-MM-yy") & ".txt"
 
             ' create the file if it does not exist
             fs = New FileStream(log, FileMode.OpenOrCreate, FileAccess.ReadWrite)
@@ -273,7 +267,7 @@ Public Class clsGeneralMethods
         Dim cmdSelect As OleDbCommand
         Dim strConnectionString As String = ""
         ' The extension is lowercased, so ".XLS" and ".XLSX" are accepted.
-        Dim strExtension As String = IO.Path.GetExtension(strFile).ToString.ToLower
+        Dim strExtension As String = IO.Path.GetExtension(strFile).ToLower
         Dim strSheetName As String = "Sheet1"
 
 
@@ -347,8 +341,8 @@ Public Class clsGeneralMethods
         End If
 
         Dim column As String
-        For grid As Integer = 0 To (arrNames.Length - 1)
-            column = LCase(arrNames(grid))
+        For intColumn As Integer = 0 To (arrNames.Length - 1)
+            column = LCase(arrNames(intColumn))
             If Not (String.IsNullOrEmpty(column)) Then
                 Select Case column
                 Case "site"
@@ -397,7 +391,7 @@ Public Class clsGeneralMethods
         Try
             Dim arrNames As String() = reader.ReadLine().Split(delimiter.ToCharArray())
             Dim line As String
-            Dim column As String
+            Dim strRow As String
             Dim tempArry As String()
             Dim fields As String
             Dim blnAdd As Boolean
@@ -424,7 +418,7 @@ Public Class clsGeneralMethods
                     strCleanName = strNameTemp.Replace("#", "")
                     strCleanName = strCleanName.Replace("'", "")
                     strCleanName = strCleanName.Replace("&", "")
-                    strCleanName = strCleanName.Replace(Chr(34), "")
+                    strCleanName = strCleanName.Replace(ControlChars.Quote, "")
 
                     If Not (ds.Tables(strTablename).Columns.Contains(strCleanName)) Then
                         ds.Tables(strTablename).Columns.Add(strCleanName)
@@ -444,9 +438,9 @@ Public Class clsGeneralMethods
             ' Rows are split on CR only.
             tempArry = line.Split(vbCr.ToCharArray())
 
-            For Each column In tempArry
+            For Each strRow In tempArry
                 intCount = intCount + 1
-                fields = column.ToString
+                fields = strRow
                 fields = Trim(fields)
 
                 ' A trimmed line shorter than 5 characters ends the import, so no later lines are
@@ -469,8 +463,8 @@ Public Class clsGeneralMethods
 
                     strTempQuote = fields
                     intSearchStart = strTempQuote.IndexOf(fields)
-                    intStartQuote = strTempQuote.IndexOf(Chr(34), intSearchStart)      ' look for a starting quote
-                    intEndQuote = strTempQuote.IndexOf(Chr(34), intStartQuote + 1)     ' look for the next quote
+                    intStartQuote = strTempQuote.IndexOf(ControlChars.Quote, intSearchStart)      ' look for a starting quote
+                    intEndQuote = strTempQuote.IndexOf(ControlChars.Quote, intStartQuote + 1)     ' look for the next quote
 
                     If (intStartQuote = -1) Then
                         Exit Do
@@ -479,8 +473,8 @@ Public Class clsGeneralMethods
                     ' find first starting quote
                     strColumn = strTempQuote.Substring(intStartQuote + 1, intEndQuote - intStartQuote - 1)
                     strCleanQuote = strTempQuote.Substring(intStartQuote + 1, intEndQuote - intStartQuote - 1).Replace(",", ";;")
-                    strCleanQuote = strCleanQuote.Replace(Chr(34), "")
-                    fields = fields.Replace(Chr(34) & strColumn & Chr(34), strCleanQuote)
+                    strCleanQuote = strCleanQuote.Replace(ControlChars.Quote, "")
+                    fields = fields.Replace(ControlChars.Quote & strColumn & ControlChars.Quote, strCleanQuote)
 
                     intCount2 = intCount2 + 1
 
@@ -497,7 +491,7 @@ Public Class clsGeneralMethods
                         Exit For
                     End If
 
-                    Dim strColumnFields As String = Trim(arrTempColumn(intCount2).ToString)  ' Remove white spaces
+                    Dim strColumnFields As String = Trim(arrTempColumn(intCount2))  ' Remove white spaces
 
                     ' EXIT FOR LOOP, IF FIRST COLUMN IS EMPTY STRING OR NULL
                     If String.IsNullOrEmpty(strColumnFields) And intCount2 = 0 Then
@@ -507,9 +501,9 @@ Public Class clsGeneralMethods
                     ' dont add a delimiter if it is the first column
                     If String.IsNullOrEmpty(strRowData) Then
                         ' Only the first field of each row is passed through StripControlChars.
-                        strRowData = StripControlChars(arrTempColumn(intCount2).ToString, False)
+                        strRowData = StripControlChars(arrTempColumn(intCount2), False)
                     Else
-                        strRowData = strRowData & New String(delimiter.ToString.ToCharArray) & arrTempColumn(intCount2).ToString
+                        strRowData = strRowData & delimiter & arrTempColumn(intCount2)
                     End If
 
                 Next
