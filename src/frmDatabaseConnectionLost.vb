@@ -200,25 +200,25 @@ Public Class frmDatabaseConnectionLost
 
     Private Sub btnDBFilePath_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDBFilePath.Click
         ' A cancelled browse returns "", which leaves a backslash followed by the file name.
-        txtDBFilePath.Text = BrowseFile() & "\" & gStrDBFileName
+        txtDBFilePath.Text = BrowseFolder() & "\" & gStrDBFileName
     End Sub
 
-    Private Function BrowseFile() As String
+    Private Function BrowseFolder() As String
         Dim dlg As FolderBrowserDialog = New FolderBrowserDialog()
-        Dim strFileName As String = ""
+        Dim strFolderPath As String = ""
 
         dlg.ShowNewFolderButton = True
         dlg.RootFolder = Environment.SpecialFolder.MyComputer
         If (dlg.ShowDialog() = DialogResult.OK) Then
-            strFileName = dlg.SelectedPath
+            strFolderPath = dlg.SelectedPath
         End If
         dlg.Dispose()
 
-        Return strFileName
+        Return strFolderPath
     End Function
 
     Private Sub btnDBLogPath_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDBLogPath.Click
-        txtDBLogPath.Text = BrowseFile() & "\" & gStrDBLogName
+        txtDBLogPath.Text = BrowseFolder() & "\" & gStrDBLogName
     End Sub
 
 #End Region

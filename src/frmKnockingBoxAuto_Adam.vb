@@ -328,15 +328,15 @@ Public Class frmKnockingBoxAuto_Adam
     End Sub
 
     Private Sub ControlGate(ByVal blnIsOpen As Boolean)
-        Dim inGatePort As Integer = g_strGatePort
+        Dim intGatePort As Integer = g_strGatePort
 
         Try
             If blnIsOpen Then
 
-                clsAdam4050.SendIO(inGatePort, True)
+                clsAdam4050.SendIO(intGatePort, True)
                 lblPrompt.Text = "Gate Open..."
             Else
-                clsAdam4050.SendIO(inGatePort, False)
+                clsAdam4050.SendIO(intGatePort, False)
                 lblPrompt.Text = "Gate Closed...Waiting for RFiD..."
 
             End If
@@ -454,29 +454,29 @@ Public Class frmKnockingBoxAuto_Adam
 
             Dim strKnockingBoxRFID As String
             Dim strKnockingBoxName As String
-            Dim stkKnockingBoxHeifer As String
+            Dim strKnockingBoxHeifer As String
             Dim strTag As String
             Dim strUnTag As String
 
             strKnockingBoxRFID = strReceivedData.Replace(" ", "")
             strKnockingBoxName = ""
-            stkKnockingBoxHeifer = 0
+            strKnockingBoxHeifer = 0
             strTag = ""
             strUnTag = ""
 
             If strNLISException <> "" Then
                 ControlWarning(True)
 
-                Dim frmScheduledNotes As New frmNLISException(strNLISException, strNLISInstructions)
-                frmScheduledNotes.ShowDialog()
+                Dim frmNLISExceptionDialog As New frmNLISException(strNLISException, strNLISInstructions)
+                frmNLISExceptionDialog.ShowDialog()
                 ControlWarning(False)
 
 
                 'Insert Into database.. save knocking box data
-                clsDbKNOCKINGBOX.Insert(strKnockingBoxRFID, strKnockingBoxName, stkKnockingBoxHeifer, strTag, strUnTag, False, True, strNLISException, strNLISInstructions, Now(), Nothing, Nothing, Nothing)
+                clsDbKNOCKINGBOX.Insert(strKnockingBoxRFID, strKnockingBoxName, strKnockingBoxHeifer, strTag, strUnTag, False, True, strNLISException, strNLISInstructions, Now(), Nothing, Nothing, Nothing)
             Else
                 'Insert Into database.. save knocking box data
-                clsDbKNOCKINGBOX.Insert(strKnockingBoxRFID, strKnockingBoxName, stkKnockingBoxHeifer, strTag, strUnTag, False, False, "", "", Now(), Nothing, Nothing, Nothing)
+                clsDbKNOCKINGBOX.Insert(strKnockingBoxRFID, strKnockingBoxName, strKnockingBoxHeifer, strTag, strUnTag, False, False, "", "", Now(), Nothing, Nothing, Nothing)
             End If
 
             'Reset All after save.. or if no instruction
